@@ -5,19 +5,6 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' MaxPoint is the last point index, so a sweep has MaxPoint + 1 points.
-    ''' </summary>
-    Private Const MaxPoint As Int32 = 266
-    Private Const fmin As Int32 = 50000
-    Private Const PORTWAIT As Int32 = 10
-    ''' <summary>
-    ''' The character code that starts a record from the device.
-    ''' </summary>
-    Private Const BLUETOOTH_BETRIEB As Int32 = 12
-    Private Const CRLF As String = ControlChars.CrLf
-    Private Const MsgboxTitel As String = "PELDERIX-VA3"
-
-    ''' <summary>
     ''' Reads all waiting characters and steps the record state machine for each one.
     ''' </summary>
     Private Sub DatenVerarbeiten()

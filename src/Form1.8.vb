@@ -4,12 +4,6 @@ Imports System.IO.Ports
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    Private Const G0 As Single = 0.02F
-    ''' <summary>
-    ''' Start angle, in degrees, of the Smith arcs below the axis.
-    ''' </summary>
-    Private Const DxFreiSmith As Single = 90.0F
-
     ''' <summary>
     ''' Fills entries 0 to maxxIndex inclusive. Nothing is computed for the Smith chart, so the
     ''' arrays keep their previous content.

@@ -669,7 +669,6 @@ Partial Class Form1
         '
         'SerialPort1
         '
-        Me.SerialPort1.ReceivedBytesThreshold = 64
         '
         'Timer2
         '

@@ -1,0 +1,77 @@
+Imports System.Threading
+Imports Microsoft.Win32
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Runs the program's forms on one STA thread with a message loop, the thread on which the
+''' default instances My.Forms.Form1 and Form3 live, as in the program itself.
+''' </summary>
+Friend Module Programm
+    Public Const Schluessel As String = "Software\ExampleAuthor\TELVIVIO_MkIII"
+    Private Traeger As Control
+    Private Aktiv As Global.BRAVIVO.Form1
+
+    Private Sub UiThreadStarten()
+        If Traeger IsNot Nothing Then Return
+        Dim Bereit As New ManualResetEvent(False)
+        Dim T As New Thread(Sub()
+                                Dim C As New Control()
+                                C.CreateControl()
+                                Dim H As IntPtr = C.Handle
+                                Traeger = C
+                                Bereit.Set()
+                                Application.Run()
+                            End Sub)
+        T.SetApartmentState(ApartmentState.STA)
+        T.IsBackground = True
+        T.Start()
+        Bereit.WaitOne()
+    End Sub
+
+    ''' <summary>Runs f on the program's thread and returns its result.</summary>
+    Public Function Auf(Of T)(f As Func(Of T)) As T
+        UiThreadStarten()
+        Return CType(Traeger.Invoke(f), T)
+    End Function
+
+    Public Sub Auf(a As Action)
+        UiThreadStarten()
+        Traeger.Invoke(a)
+    End Sub
+
+    ''' <summary>Starts a on the program's thread without waiting, e.g. a click that opens a modal box.</summary>
+    Public Sub Anstossen(a As Action)
+        UiThreadStarten()
+        Traeger.BeginInvoke(a)
+    End Sub
+
+    ''' <summary>Waits up to the given seconds for the condition, checked on the program's thread.</summary>
+    Public Function Warten(Bedingung As Func(Of Boolean), Optional Sekunden As Double = 10) As Boolean
+        Dim Ende As Date = Now.AddSeconds(Sekunden)
+        Do
+            If Auf(Bedingung) Then Return True
+            Thread.Sleep(50)
+        Loop While Now < Ende
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' Closes the last main form, clears the settings an earlier run left in the registry and shows
+    ''' the default instance of Form1, as the program's start does.
+    ''' </summary>
+    Public Function Starten() As Global.BRAVIVO.Form1
+        Auf(Sub()
+                If Aktiv IsNot Nothing Then
+                    Aktiv.Close()
+                    Global.BRAVIVO.My.MyProject.Forms.Form1 = Nothing
+                    Global.BRAVIVO.My.MyProject.Forms.Form3 = Nothing
+                End If
+                Registry.CurrentUser.DeleteSubKeyTree(Schluessel, False)
+                Aktiv = Global.BRAVIVO.My.MyProject.Forms.Form1
+                Aktiv.Show()
+            End Sub)
+        Thread.Sleep(300)
+        Return Aktiv
+    End Function
+End Module
