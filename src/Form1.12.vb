@@ -201,8 +201,8 @@ Partial Public Class Form1
             Ports = SerialPort.GetPortNames()                                   'in Ports die COM-Ports anfordern
 
             For k = 0 To Ports.Length - 1                                       'alle vorhandenen COM-Ports von Ports(0) ... 
-                ' Ports whose names do not start with "COM" are left out of the list.
-                If Ports(k).StartsWith("COM") Then
+                ' Ports whose names start neither with "COM" nor with "/dev/" are left out of the list.
+                If Ports(k).StartsWith("COM") Or Ports(k).StartsWith("/dev/") Then
                     m = Len(Ports(k))
                     CommName = "COM"
                     ' Mid$ counts from 1, so position 4 is the first character after "COM".
@@ -214,6 +214,7 @@ Partial Public Class Form1
                             CommName = CommName & c                             'ja, dann an Namen anhängen
                         End If
                     Next
+                    If Ports(k).StartsWith("/dev/") Then CommName = Ports(k)
                     ListBox1.Items.Add(CommName)
                     If CommName = PortName Then
                         ListBox1.SelectedIndex = k
@@ -269,7 +270,7 @@ Partial Public Class Form1
         ' A click with no entry selected leaves the port and registry unchanged but still closes
         ' the list.
         LoadText = CStr(ListBox1.SelectedItem)                                  'Auswahl der Schnittstelle oder abbrechen
-        If LoadText IsNot Nothing AndAlso LoadText.StartsWith("COM") Then
+        If LoadText IsNot Nothing AndAlso (LoadText.StartsWith("COM") Or LoadText.StartsWith("/dev/")) Then
             PortName = LoadText
             SerialPort1.PortName = LoadText
             ' CreateSubKey opens the key under HKEY_CURRENT_USER or creates it, so the chosen port

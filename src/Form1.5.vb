@@ -274,7 +274,7 @@ Partial Public Class Form1
                 ' Ports must hold at least one entry and PortZeiger must lie between 0 and
                 ' Ports.Length - 1.
                 PortName = Ports(PortZeiger)
-                If PortName.StartsWith("COM") Then
+                If PortName.StartsWith("COM") Or PortName.StartsWith("/dev/") Then
                     j = Len(PortName)
                     ausgabe = "COM"
                     ' Only the digits after "COM" are kept, so a name like "COM4" followed by a
@@ -286,6 +286,7 @@ Partial Public Class Form1
                             ausgabe = ausgabe & zeichen
                         End If
                     Next
+                    If PortName.StartsWith("/dev/") Then ausgabe = PortName
                     ' SerialPort only accepts a new PortName while it is closed, which is why the
                     ' failed probe in state 4 closes the port before returning to state 1.
                     SerialPort1.PortName = ausgabe

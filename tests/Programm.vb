@@ -1,3 +1,5 @@
+Imports System.Globalization
+Imports System.Reflection
 Imports System.Threading
 Imports Microsoft.Win32
 
@@ -16,6 +18,7 @@ Friend Module Programm
         If Traeger IsNot Nothing Then Return
         Dim Bereit As New ManualResetEvent(False)
         Dim T As New Thread(Sub()
+                                Thread.CurrentThread.CurrentCulture = CultureInfo.InvariantCulture
                                 Dim C As New Control()
                                 C.CreateControl()
                                 Dim H As IntPtr = C.Handle
@@ -57,16 +60,52 @@ Friend Module Programm
     End Function
 
     ''' <summary>
-    ''' Closes the last main form, clears the settings an earlier run left in the registry and shows
-    ''' the default instance of Form1, as the program's start does.
+    ''' Clicks through a (Begin-invoked, so not waited for), and answers the message box that it
+    ''' opens from a timer started before the click. Returns the box's text, or Nothing if none came.
     ''' </summary>
-    Public Function Starten() As Global.BRAVIVO.Form1
+    Public Function MeldungBeantworten(Klick As Action, Optional Antwort As DialogResult = DialogResult.OK,
+                                       Optional Sekunden As Double = 15) As String
+        Dim Meldung As String = Nothing
+        Auf(Sub()
+                Dim T As New System.Windows.Forms.Timer With {.Interval = 100}
+                AddHandler T.Tick, Sub()
+                                       For Each Fm As Form In Application.OpenForms
+                                           ' Mono's message box keeps its text in this field.
+                                           Dim Feld = Fm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                                           If Feld IsNot Nothing Then
+                                               T.Stop()
+                                               Meldung = CStr(Feld.GetValue(Fm))
+                                               Fm.DialogResult = Antwort
+                                               Exit For
+                                           End If
+                                       Next
+                                   End Sub
+                T.Start()
+            End Sub)
+        Anstossen(Klick)
+        Warten(Function() Meldung IsNot Nothing, Sekunden)
+        Return Meldung
+    End Function
+
+    ''' <summary>Closes the last main form and drops the default instances.</summary>
+    Public Sub Schliessen()
         Auf(Sub()
                 If Aktiv IsNot Nothing Then
                     Aktiv.Close()
                     Global.BRAVIVO.My.MyProject.Forms.Form1 = Nothing
                     Global.BRAVIVO.My.MyProject.Forms.Form3 = Nothing
+                    Aktiv = Nothing
                 End If
+            End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Closes the last main form, clears the settings an earlier run left in the registry and shows
+    ''' the default instance of Form1, as the program's start does.
+    ''' </summary>
+    Public Function Starten() As Global.BRAVIVO.Form1
+        Schliessen()
+        Auf(Sub()
                 Registry.CurrentUser.DeleteSubKeyTree(Schluessel, False)
                 Aktiv = Global.BRAVIVO.My.MyProject.Forms.Form1
                 Aktiv.Show()

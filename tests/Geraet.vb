@@ -1,0 +1,52 @@
+Imports System.IO
+
+''' <summary>
+''' Starts the analyzer stand-in (stubs/Analysator) on /dev/ttyUSB0 with the given arguments.
+''' </summary>
+Friend Module Geraet
+    Private Prozess As Process
+
+    Public Sub Starten(ParamArray Argumente As String())
+        Programm.Schliessen()
+        Beenden()
+        Dim Ausgabe As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)   ' tests/bin/<Konfiguration>/net48
+        Dim Wurzel As String = Ausgabe.Parent.Parent.Parent.Parent.FullName
+        Dim Exe As String = Path.Combine(Wurzel, "stubs", "Analysator", "bin", Ausgabe.Parent.Name, "net48", "Analysator.exe")
+        Dim Info As New ProcessStartInfo("mono", """" & Exe & """ " & String.Join(" ", Argumente)) With {
+            .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
+        Prozess = Process.Start(Info)
+        Static Angemeldet As Boolean
+        If Not Angemeldet Then AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() Beenden()
+        Angemeldet = True
+        Assert.StartsWith("Analysator auf", Prozess.StandardOutput.ReadLine())
+    End Sub
+
+    ''' <summary>
+    ''' Starts the stand-in and the main form, connects through the Datei menu and waits for the
+    ''' first whole sweep.
+    ''' </summary>
+    Public Function Verbinden(ParamArray Argumente As String()) As Global.BRAVIVO.Form1
+        Starten(Argumente)
+        Dim F = Programm.Starten()
+        Auf(Sub() F.VerbindenMenuItem1.PerformClick())
+        Assert.True(Warten(Function() F.Schnittstelle_gefunden))
+        NaechsterSatz(F)
+        Return F
+    End Function
+
+    ''' <summary>Waits until the program has taken and drawn the next whole sweep(s).</summary>
+    Public Sub NaechsterSatz(F As Global.BRAVIVO.Form1, Optional Anzahl As Integer = 1)
+        For n As Integer = 1 To Anzahl
+            Auf(Sub() F.Frequenz(266) = 0)
+            Assert.True(Warten(Function() F.Frequenz(266) <> 0))
+        Next
+    End Sub
+
+    Public Sub Beenden()
+        If Prozess IsNot Nothing AndAlso Not Prozess.HasExited Then
+            Prozess.Kill()
+            Prozess.WaitForExit()
+        End If
+        Prozess = Nothing
+    End Sub
+End Module
