@@ -570,10 +570,10 @@ Partial Public Class Form1
                     HScrollBar4.Maximum = MaxPoint
 
 
-                    HScrollBar1.Value = Marker1Rel * xLaenge
-                    HScrollBar2.Value = Marker2Rel * xLaenge
-                    HScrollBar3.Value = Marker3Rel * xLaenge
-                    HScrollBar4.Value = Marker4Rel * xLaenge
+                    HScrollBar1.Value = Marker1Rel * 266
+                    HScrollBar2.Value = Marker2Rel * 266
+                    HScrollBar3.Value = Marker3Rel * 266
+                    HScrollBar4.Value = Marker4Rel * 266
                 End If
 
             End If

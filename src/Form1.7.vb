@@ -217,8 +217,8 @@ Partial Public Class Form1
                 Case 4
 
                     ' This overwrites the shared yScale with the full plot height, so amplitude 1
-                    ' maps to yOben and 0 maps to yUnten. Cases 0 and 1 and the marker code read
-                    ' the same field.
+                    ' maps to yOben and 0 maps to yUnten. Cases 0 and 1 read the same field; the
+                    ' marker code sets it the same way before it reads it.
                     yScale = (yUnten - yOben)
                     y1 = yUnten - CInt(Amplitude(i) * yScale)
 
@@ -591,6 +591,7 @@ Partial Public Class Form1
 
                     Case 4                                                      ' lineare Darstellung
 
+                        yScale = (yUnten - yOben)
                         y1 = yUnten - CInt(AmplM(rang) * yScale)
 
                         If y1 > yUnten Then y1 = yUnten Else If y1 < yOben Then y1 = yOben

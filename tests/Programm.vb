@@ -59,6 +59,17 @@ Friend Module Programm
         Return False
     End Function
 
+    ''' <summary>Raises a control's event through its On... method, as a key press or click does.</summary>
+    Public Sub Ausloesen(Ctrl As Control, Ereignis As String, Args As EventArgs)
+        Dim T As Type = Ctrl.GetType()
+        Dim M As MethodInfo = Nothing
+        While M Is Nothing
+            M = T.GetMethod("On" & Ereignis, BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.DeclaredOnly)
+            T = T.BaseType
+        End While
+        M.Invoke(Ctrl, {Args})
+    End Sub
+
     ''' <summary>
     ''' Clicks through a (Begin-invoked, so not waited for), and answers the message box that it
     ''' opens from a timer started before the click. Returns the box's text, or Nothing if none came.
@@ -103,10 +114,10 @@ Friend Module Programm
     ''' Closes the last main form, clears the settings an earlier run left in the registry and shows
     ''' the default instance of Form1, as the program's start does.
     ''' </summary>
-    Public Function Starten() As Global.BRAVIVO.Form1
+    Public Function Starten(Optional Zuruecksetzen As Boolean = True) As Global.BRAVIVO.Form1
         Schliessen()
         Auf(Sub()
-                Registry.CurrentUser.DeleteSubKeyTree(Schluessel, False)
+                If Zuruecksetzen Then Registry.CurrentUser.DeleteSubKeyTree(Schluessel, False)
                 Aktiv = Global.BRAVIVO.My.MyProject.Forms.Form1
                 Aktiv.Show()
             End Sub)
