@@ -743,7 +743,7 @@ Partial Public Class Form1
 
                 ' The first line identifies the file type; any other first line ends with the
                 ' header message.
-                If FileElement(0).StartsWith("FA-VA_Mk3 - Kurvendatei") Then
+                If FileElement(0).StartsWith("PELDERIX-VA_Mk3 - Kurvendatei") Then
 
 
                     Pruefsumme = False

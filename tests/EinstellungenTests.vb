@@ -3,20 +3,6 @@ Imports Microsoft.Win32
 
 Public Class EinstellungenTests
 
-    ''' <summary>Types text into a box and presses Enter, as a user would.</summary>
-    Private Shared Sub Eingeben(Box As TextBox, Text As String)
-        Box.Text = Text
-        Ausloesen(Box, "KeyPress", New KeyPressEventArgs(ControlChars.Cr))
-    End Sub
-
-    Private Shared Function Knopf(F As Global.BRAVIVO.Form1, Name As String) As Button
-        Return CType(F.Controls.Find(Name, True)(0), Button)
-    End Function
-
-    Private Shared Function Balken(F As Global.BRAVIVO.Form1, Nr As Integer) As HScrollBar
-        Return CType(F.Controls.Find("HScrollBar" & Nr, True)(0), HScrollBar)
-    End Function
-
     ''' <summary>The stand-in's default load, 30 Ohm + 1 µH + 100 pF in series.</summary>
     Private Shared Function Last(f As Double) As Numerics.Complex
         Dim w As Double = 2 * PI * f
@@ -79,7 +65,7 @@ Public Class EinstellungenTests
     <Fact>
     Public Sub BandknopfSetztStartUndStopp()
         Dim F = Geraet.Verbinden()
-        Auf(Sub() Knopf(F, "Button_40m").PerformClick())
+        Auf(Sub() Element(Of Button)(F, "Button_40m").PerformClick())
         Geraet.NaechsterSatz(F, 2)
         Auf(Sub()
                 Assert.Equal("7.000M", F.TextBox1.Text)
@@ -90,22 +76,22 @@ Public Class EinstellungenTests
     <Fact>
     Public Sub SpeicherbankZeigtGespeichertenSweepUndZurueck()
         Dim F = Geraet.Verbinden()
-        Auf(Sub() Knopf(F, "Button2").PerformClick())
+        Auf(Sub() Element(Of Button)(F, "Button2").PerformClick())
         Geraet.NaechsterSatz(F, 2)
         Auf(Sub()
-                Assert.Equal(Color.Coral, Knopf(F, "Button2").BackColor)
+                Assert.Equal(Color.Coral, Element(Of Button)(F, "Button2").BackColor)
                 Assert.True(F.TextBox1.ReadOnly)
-                Assert.False(Knopf(F, "Button_40m").Visible)
+                Assert.False(Element(Of Button)(F, "Button_40m").Visible)
                 Assert.Equal(2000000, F.Frequenz(0))
                 Assert.Equal(20000000, F.Frequenz(266))
                 Assert.InRange(F.Blindwiderstand(133), Last(F.Frequenz(133)).Imaginary - 0.051, Last(F.Frequenz(133)).Imaginary + 0.051)
-                Knopf(F, "Button0").PerformClick()
+                Element(Of Button)(F, "Button0").PerformClick()
             End Sub)
         Geraet.NaechsterSatz(F, 2)
         Auf(Sub()
-                Assert.Equal(Color.LightGreen, Knopf(F, "Button0").BackColor)
+                Assert.Equal(Color.LightGreen, Element(Of Button)(F, "Button0").BackColor)
                 Assert.False(F.TextBox1.ReadOnly)
-                Assert.True(Knopf(F, "Button_40m").Visible)
+                Assert.True(Element(Of Button)(F, "Button_40m").Visible)
                 Assert.Equal(1000000, F.Frequenz(0))
             End Sub)
     End Sub
@@ -143,16 +129,16 @@ Public Class EinstellungenTests
     Public Sub MarkerFolgenBalkenUndKlick()
         Dim F = Geraet.Verbinden()
         Auf(Sub()
-                Balken(F, 1).Value = Balken(F, 1).Maximum \ 2
+                Element(Of HScrollBar)(F, "HScrollBar1").Value = Element(Of HScrollBar)(F, "HScrollBar1").Maximum \ 2
                 Ausloesen(F, "MouseDown", New MouseEventArgs(MouseButtons.Left, 1, F.xLinks + 40, F.yOben + 100, 0))
             End Sub)
         Geraet.NaechsterSatz(F)
         Auf(Sub()
                 ' The click 40 px right of the chart's edge took the nearest marker, 2.
-                Assert.Equal(40, Balken(F, 2).Value)
+                Assert.Equal(40, Element(Of HScrollBar)(F, "HScrollBar2").Value)
                 For Each Nr In {1, 2}
                     Dim fM As Integer = F.fM(Nr)
-                    Dim Rel As Double = Balken(F, Nr).Value / Balken(F, Nr).Maximum
+                    Dim Rel As Double = Element(Of HScrollBar)(F, "HScrollBar" & Nr).Value / Element(Of HScrollBar)(F, "HScrollBar" & Nr).Maximum
                     Assert.Equal(CInt(F.fStart * Pow(30, Rel)), fM)
                     Dim Box = F.Controls.Find("Markerbox" & Nr, True)(0)
                     Dim Texte = Box.Controls.OfType(Of Label).ToDictionary(Function(L) L.Name, Function(L) L.Text)
@@ -171,8 +157,8 @@ Public Class EinstellungenTests
         Registry.CurrentUser.CreateSubKey(Programm.Schluessel).SetValue("Darstellungsart", 3)
         Dim F = Programm.Starten(False)
         Auf(Sub()
-                Assert.Equal(266, Balken(F, 4).Maximum)
-                Assert.Equal(CInt(0.16 * 266), Balken(F, 4).Value)
+                Assert.Equal(266, Element(Of HScrollBar)(F, "HScrollBar4").Maximum)
+                Assert.Equal(CInt(0.16 * 266), Element(Of HScrollBar)(F, "HScrollBar4").Value)
             End Sub)
     End Sub
 

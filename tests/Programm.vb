@@ -59,6 +59,17 @@ Friend Module Programm
         Return False
     End Function
 
+    ''' <summary>Types text into a box and presses Enter, as a user would.</summary>
+    Public Sub Eingeben(Box As TextBox, Text As String)
+        Box.Text = Text
+        Ausloesen(Box, "KeyPress", New KeyPressEventArgs(ControlChars.Cr))
+    End Sub
+
+    ''' <summary>A control of the form by its name, also one the form keeps private.</summary>
+    Public Function Element(Of T As Control)(F As Form, Name As String) As T
+        Return CType(F.Controls.Find(Name, True)(0), T)
+    End Function
+
     ''' <summary>Raises a control's event through its On... method, as a key press or click does.</summary>
     Public Sub Ausloesen(Ctrl As Control, Ereignis As String, Args As EventArgs)
         Dim T As Type = Ctrl.GetType()
@@ -71,31 +82,45 @@ Friend Module Programm
     End Sub
 
     ''' <summary>
-    ''' Clicks through a (Begin-invoked, so not waited for), and answers the message box that it
-    ''' opens from a timer started before the click. Returns the box's text, or Nothing if none came.
+    ''' Clicks through (Begin-invoked, so not waited for here) and answers the dialogs that the click
+    ''' opens from a timer started before it: a file dialog gets the name Datei and its Save/Open
+    ''' button, a message box gets Antwort. Waits until the click's handler has returned, and gives
+    ''' the message boxes' texts joined by " | ", or Nothing if none came. Nachlauf: seconds to wait
+    ''' on for a box that a timer of the program opens later.
     ''' </summary>
     Public Function MeldungBeantworten(Klick As Action, Optional Antwort As DialogResult = DialogResult.OK,
-                                       Optional Sekunden As Double = 15) As String
-        Dim Meldung As String = Nothing
+                                       Optional Datei As String = Nothing, Optional Nachlauf As Double = 0) As String
+        Dim Meldungen As New List(Of String)
+        Dim Fertig As Boolean = False
+        Dim T As System.Windows.Forms.Timer = Nothing
         Auf(Sub()
-                Dim T As New System.Windows.Forms.Timer With {.Interval = 100}
+                T = New System.Windows.Forms.Timer With {.Interval = 100}
                 AddHandler T.Tick, Sub()
-                                       For Each Fm As Form In Application.OpenForms
+                                       For Each Fm As Form In Application.OpenForms.Cast(Of Form).ToList()
                                            ' Mono's message box keeps its text in this field.
                                            Dim Feld = Fm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-                                           If Feld IsNot Nothing Then
-                                               T.Stop()
-                                               Meldung = CStr(Feld.GetValue(Fm))
+                                           If Feld IsNot Nothing AndAlso Fm.Visible Then
+                                               Meldungen.Add(CStr(Feld.GetValue(Fm)))
                                                Fm.DialogResult = Antwort
-                                               Exit For
+                                           ElseIf Fm.GetType().Name = "DialogForm" AndAlso Fm.Visible Then
+                                               Fm.Controls.OfType(Of ComboBox).First(Function(C) C.DropDownStyle = ComboBoxStyle.DropDown).Text = Datei
+                                               CType(Fm.AcceptButton, Button).PerformClick()
                                            End If
                                        Next
                                    End Sub
                 T.Start()
             End Sub)
-        Anstossen(Klick)
-        Warten(Function() Meldung IsNot Nothing, Sekunden)
-        Return Meldung
+        Anstossen(Sub()
+                      Try
+                          Klick()
+                      Finally
+                          Fertig = True
+                      End Try
+                  End Sub)
+        Warten(Function() Fertig, 30)
+        If Nachlauf > 0 Then Warten(Function() Meldungen.Count > 0, Nachlauf)
+        Auf(Sub() T.Stop())
+        Return If(Meldungen.Count = 0, Nothing, String.Join(" | ", Meldungen))
     End Function
 
     ''' <summary>Closes the last main form and drops the default instances.</summary>

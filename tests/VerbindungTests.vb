@@ -56,7 +56,7 @@ Public Class VerbindungTests
     Public Sub OhneAntwortEndetSucheMitMeldung()
         Geraet.Starten("Aus")
         Dim F = Programm.Starten()
-        Assert.Equal("Schnittstelle antwortet nicht.", MeldungBeantworten(Sub() F.VerbindenMenuItem1.PerformClick()))
+        Assert.Equal("Schnittstelle antwortet nicht.", MeldungBeantworten(Sub() F.VerbindenMenuItem1.PerformClick(), Nachlauf:=15))
         Assert.False(Auf(Function() F.Schnittstelle_gefunden))
     End Sub
 
