@@ -561,9 +561,12 @@ Partial Public Class Form1
     ' aus dem Cache geholt wird
     Private Sub Form1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
 
-        ' PaintFlag is cleared by the 10000 tick of Timer5; after that, Paint no longer redraws.
+        ' PaintFlag is cleared by the 10000 tick of Timer5; after that, Paint schedules the
+        ' delayed redraw of Timer5 instead, for an area a menu, list or dialog uncovered.
         If PaintFlag Then
             GrafikAktualisieren()
+        Else
+            Timer5.Start()
         End If
 
     End Sub

@@ -16,4 +16,17 @@ Public Class StartTests
             End Sub)
     End Sub
 
+    <Fact>
+    Public Sub FreigelegteFlaecheWirdVerzoegertNeuGezeichnet()
+        Dim F = Programm.Starten()
+        Auf(Sub()
+                F.PaintFlag = False
+                F.Timer5.Stop()
+                Using G = F.CreateGraphics()
+                    Ausloesen(F, "Paint", New PaintEventArgs(G, F.ClientRectangle))
+                End Using
+                Assert.True(F.Timer5.Enabled)
+            End Sub)
+    End Sub
+
 End Class
