@@ -4,20 +4,26 @@ Imports System.IO
 ''' Starts the analyzer stand-in (stubs/Analysator) on /dev/ttyUSB0 with the given arguments.
 ''' </summary>
 Friend Module Geraet
-    Private Prozess As Process
+    Private ReadOnly Prozesse As New List(Of Process)
 
     Public Sub Starten(ParamArray Argumente As String())
         Programm.Schliessen()
         Beenden()
+        Static Angemeldet As Boolean
+        If Not Angemeldet Then AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() Beenden()
+        Angemeldet = True
+        Dazu(Argumente)
+    End Sub
+
+    ''' <summary>Starts one more stand-in beside the running ones, e.g. on another port.</summary>
+    Public Sub Dazu(ParamArray Argumente As String())
         Dim Ausgabe As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)   ' tests/bin/<Konfiguration>/net48
         Dim Wurzel As String = Ausgabe.Parent.Parent.Parent.Parent.FullName
         Dim Exe As String = Path.Combine(Wurzel, "stubs", "Analysator", "bin", Ausgabe.Parent.Name, "net48", "Analysator.exe")
         Dim Info As New ProcessStartInfo("mono", """" & Exe & """ " & String.Join(" ", Argumente)) With {
             .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
-        Prozess = Process.Start(Info)
-        Static Angemeldet As Boolean
-        If Not Angemeldet Then AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() Beenden()
-        Angemeldet = True
+        Dim Prozess = Process.Start(Info)
+        Prozesse.Add(Prozess)
         Assert.StartsWith("Analysator auf", Prozess.StandardOutput.ReadLine())
     End Sub
 
@@ -43,10 +49,12 @@ Friend Module Geraet
     End Sub
 
     Public Sub Beenden()
-        If Prozess IsNot Nothing AndAlso Not Prozess.HasExited Then
-            Prozess.Kill()
-            Prozess.WaitForExit()
-        End If
-        Prozess = Nothing
+        For Each Prozess In Prozesse
+            If Not Prozess.HasExited Then
+                Prozess.Kill()
+                Prozess.WaitForExit()
+            End If
+        Next
+        Prozesse.Clear()
     End Sub
 End Module

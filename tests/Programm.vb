@@ -14,8 +14,12 @@ Friend Module Programm
     Private Traeger As Control
     Private Aktiv As Global.BRAVIVO.Form1
 
+    Private UiThread As Thread
+
+    ''' <summary>Starts the program's thread, again after Application.Exit has ended its loop.</summary>
     Private Sub UiThreadStarten()
-        If Traeger IsNot Nothing Then Return
+        If UiThread IsNot Nothing AndAlso UiThread.IsAlive Then Return
+        Aktiv = Nothing
         Dim Bereit As New ManualResetEvent(False)
         Dim T As New Thread(Sub()
                                 Thread.CurrentThread.CurrentCulture = CultureInfo.InvariantCulture
@@ -29,6 +33,7 @@ Friend Module Programm
         T.SetApartmentState(ApartmentState.STA)
         T.IsBackground = True
         T.Start()
+        UiThread = T
         Bereit.WaitOne()
     End Sub
 
