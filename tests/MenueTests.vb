@@ -52,7 +52,8 @@ Public Class MenueTests
                 F.Projektpfad = "/tmp"
             End Sub)
         Anstossen(Sub() F.BeendenMenuItem.PerformClick())
-        Assert.True(Warten(Function() F.IsDisposed, 10))
+        Assert.True(Programm.Beendet(10))
+        Assert.True(F.IsDisposed)
         Assert.False(F.SerialPort1.IsOpen)
         Dim Schluessel = Registry.CurrentUser.OpenSubKey(Programm.Schluessel)
         Assert.Equal("/tmp", Schluessel.GetValue("Projektpfad"))

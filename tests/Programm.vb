@@ -37,6 +37,11 @@ Friend Module Programm
         Bereit.WaitOne()
     End Sub
 
+    ''' <summary>Waits up to the given seconds for the program's thread to end, as Application.Exit ends it.</summary>
+    Public Function Beendet(Sekunden As Double) As Boolean
+        Return UiThread.Join(TimeSpan.FromSeconds(Sekunden))
+    End Function
+
     ''' <summary>Runs f on the program's thread and returns its result.</summary>
     Public Function Auf(Of T)(f As Func(Of T)) As T
         UiThreadStarten()
