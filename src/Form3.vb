@@ -9,8 +9,8 @@ Partial Public Class Form3
    
     Private Sub Form3_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        Label4.Text = "Version:" & vbLf & vbCr & "3.39"
-        Label5.Text = "Datum:" & vbLf & vbCr & Form1.CompileDate
+        Label4.Text = "Version:" & vbCr & vbLf & "3.39"
+        Label5.Text = "Datum:" & vbCr & vbLf & Form1.CompileDate
 
     End Sub
 

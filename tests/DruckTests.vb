@@ -1,5 +1,6 @@
 Imports System.Drawing.Printing
 
+<Collection("Programm")>
 Public Class DruckTests
 
     ''' <summary>

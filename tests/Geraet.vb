@@ -5,13 +5,11 @@ Imports System.IO
 ''' </summary>
 Friend Module Geraet
     Private ReadOnly Prozesse As New List(Of Process)
+    Private ReadOnly Verweise As New List(Of String)        ' the ports the stand-ins linked
 
     Public Sub Starten(ParamArray Argumente As String())
         Programm.Schliessen()
         Beenden()
-        Static Angemeldet As Boolean
-        If Not Angemeldet Then AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() Beenden()
-        Angemeldet = True
         Dazu(Argumente)
     End Sub
 
@@ -24,6 +22,7 @@ Friend Module Geraet
             .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
         Dim Prozess = Process.Start(Info)
         Prozesse.Add(Prozess)
+        Verweise.Add(If(Argumente.FirstOrDefault(Function(a) a.StartsWith("Port="))?.Substring(5), "/dev/ttyUSB0"))
         Assert.StartsWith("Analysator auf", Prozess.StandardOutput.ReadLine())
     End Sub
 
@@ -56,5 +55,17 @@ Friend Module Geraet
             End If
         Next
         Prozesse.Clear()
+        Verweise.ForEach(AddressOf File.Delete)
+        Verweise.Clear()
     End Sub
 End Module
+
+''' <summary>All test classes share one collection; at its end the stand-ins are stopped.</summary>
+<CollectionDefinition("Programm")>
+Public Class Aufraeumen
+    Implements ICollectionFixture(Of Aufraeumen), IDisposable
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Geraet.Beenden()
+    End Sub
+End Class

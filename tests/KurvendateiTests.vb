@@ -2,6 +2,7 @@ Imports System.Globalization
 Imports System.IO
 Imports System.Threading
 
+<Collection("Programm")>
 Public Class KurvendateiTests
 
     Private Shared ReadOnly Datei As String = Path.Combine(Path.GetTempPath(), "bravivo-kurve.csv")

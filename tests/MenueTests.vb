@@ -1,6 +1,7 @@
 Imports System.Threading
 Imports Microsoft.Win32
 
+<Collection("Programm")>
 Public Class MenueTests
 
     <Fact>
@@ -37,8 +38,8 @@ Public Class MenueTests
                 F.ÜberMenuItem.PerformClick()
                 Dim Info = Global.BRAVIVO.My.MyProject.Forms.Form3
                 Assert.True(Info.Visible)
-                Assert.Equal("Version:" & vbLf & vbCr & "3.39", Info.Label4.Text)
-                Assert.Equal("Datum:" & vbLf & vbCr & "30.08.2012", Info.Label5.Text)
+                Assert.Equal("Version:" & vbCrLf & "3.39", Info.Label4.Text)
+                Assert.Equal("Datum:" & vbCrLf & "30.08.2012", Info.Label5.Text)
                 Info.Button1.PerformClick()
                 Assert.False(Info.Visible)
             End Sub)

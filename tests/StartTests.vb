@@ -1,3 +1,4 @@
+<Collection("Programm")>
 Public Class StartTests
 
     <Fact>

@@ -1,6 +1,7 @@
 Imports System.Math
 Imports Microsoft.Win32
 
+<Collection("Programm")>
 Public Class VerbindungTests
 
     ''' <summary>Reactance of the stand-in's default load, 30 Ohm + 1 µH + 100 pF in series.</summary>
