@@ -4,12 +4,6 @@ Imports Microsoft.Win32
 <Collection("Programm")>
 Public Class EinstellungenTests
 
-    ''' <summary>The stand-in's default load, 30 Ohm + 1 µH + 100 pF in series.</summary>
-    Private Shared Function Last(f As Double) As Numerics.Complex
-        Dim w As Double = 2 * PI * f
-        Return New Numerics.Complex(30, w * 0.000001 - 1 / (w * 0.0000000001))
-    End Function
-
     <Fact>
     Public Sub StartfrequenzWirdGesendet()
         Dim F = Geraet.Verbinden()

@@ -47,6 +47,12 @@ Friend Module Geraet
         Next
     End Sub
 
+    ''' <summary>Impedance of the stand-in's default load, 30 Ohm + 1 µH + 100 pF in series, at f.</summary>
+    Public Function Last(f As Double) As Numerics.Complex
+        Dim w As Double = 2 * Math.PI * f
+        Return New Numerics.Complex(30, w * 0.000001 - 1 / (w * 0.0000000001))
+    End Function
+
     Public Sub Beenden()
         For Each Prozess In Prozesse
             If Not Prozess.HasExited Then

@@ -1,14 +1,7 @@
-Imports System.Math
 Imports Microsoft.Win32
 
 <Collection("Programm")>
 Public Class VerbindungTests
-
-    ''' <summary>Reactance of the stand-in's default load, 30 Ohm + 1 µH + 100 pF in series.</summary>
-    Private Shared Function X(f As Double) As Double
-        Dim w As Double = 2 * PI * f
-        Return w * 0.000001 - 1 / (w * 0.0000000001)
-    End Function
 
     <Fact>
     Public Sub VerbindenFindetGeraetUndZeigtSweep()
@@ -24,10 +17,10 @@ Public Class VerbindungTests
         Geraet.NaechsterSatz(F)
         Auf(Sub()
                 For Each i In {0, 100, 200, 266}
-                    Dim Xs As Double = X(F.Frequenz(i))
+                    Dim Z = Geraet.Last(F.Frequenz(i))
                     Assert.InRange(F.Wirkwiderstand(i), 29.95, 30.05)
-                    Assert.InRange(F.Blindwiderstand(i), Xs - 0.051, Xs + 0.051)
-                    Dim Betrag As Double = (New Numerics.Complex(-20, Xs) / New Numerics.Complex(80, Xs)).Magnitude
+                    Assert.InRange(F.Blindwiderstand(i), Z.Imaginary - 0.051, Z.Imaginary + 0.051)
+                    Dim Betrag As Double = ((Z - 50) / (Z + 50)).Magnitude
                     Assert.InRange(F.SWR(i), (1 + Betrag) / (1 - Betrag) * 0.99, (1 + Betrag) / (1 - Betrag) * 1.01)
                 Next
                 Assert.Equal(1000000, F.Frequenz(0))
