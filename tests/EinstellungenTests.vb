@@ -141,6 +141,9 @@ Public Class EinstellungenTests
                     Assert.Equal(Format(fM / 1000000, "#.0000") & " MHz", Texte("Label" & Erster))
                     Assert.Equal("30.0", Texte("Label" & (Erster + 1)))
                     Assert.InRange(CDbl(Texte("Label" & (Erster + 2))), Last(fM).Imaginary - 40, Last(fM).Imaginary + 40)
+                    Assert.InRange(CDbl(Texte("Label" & (Erster + 3))), Last(fM).Phase * 180 / PI - 0.5, Last(fM).Phase * 180 / PI + 0.5)
+                    Dim Betrag As Double = ((Last(fM) - 50) / (Last(fM) + 50)).Magnitude
+                    Assert.InRange(CDbl(Texte("Label" & (Erster + 4))), (1 + Betrag) / (1 - Betrag) * 0.9, (1 + Betrag) / (1 - Betrag) * 1.1)
                 Next
             End Sub)
     End Sub
