@@ -45,7 +45,7 @@ Module Analysator
     Private fStart As Integer = 1000000, fStop As Integer = 30000000
     Private Kabel As Integer, Laenge As Integer, Bank As Integer
     Private BankStart(7) As Integer, BankStop(7) As Integer
-    Private BankR(7)() As Double, BankX(7)() As Double
+    Private BankX(7)() As Double                        ' Blindwiderstand je Punkt; R ist frequenzunabhängig
     Private Master As Integer
     Private ReadOnly Anfragen As New Queue(Of Boolean)
 
@@ -68,9 +68,8 @@ Module Analysator
         For k As Integer = 1 To 7
             BankStart(k) = k * 1000000
             BankStop(k) = k * 10000000
-            ReDim BankR(k)(MaxPoint), BankX(k)(MaxPoint)
+            ReDim BankX(k)(MaxPoint)
             For i As Integer = 0 To MaxPoint
-                BankR(k)(i) = R
                 BankX(k)(i) = Blindwiderstand(Frequenz(BankStart(k), BankStop(k), i))
             Next
         Next
@@ -176,18 +175,12 @@ Module Analysator
         s.Append(ChrW(12))
         s.Append(String.Join(";", "Analysator", Modus, CInt(UBatt * 100), Sta, Stp, Kabel, Laenge, Bank)).Append(vbCr)
         For i As Integer = 0 To MaxPoint
-            Dim Rs As Double = R, Xs As Double
-            If Bank <> 0 Then
-                Rs = BankR(Bank)(i)
-                Xs = BankX(Bank)(i)
-            Else
-                Xs = Blindwiderstand(Frequenz(Sta, Stp, i))
-            End If
+            Dim Xs As Double = If(Bank <> 0, BankX(Bank)(i), Blindwiderstand(Frequenz(Sta, Stp, i)))
             If Modus = 2 Then
-                s.Append(CInt(Rs * 10)).Append(";"c).Append(CInt(Xs * 10))
+                s.Append(CInt(R * 10)).Append(";"c).Append(CInt(Xs * 10))
             Else
-                Dim Betrag As Double = 100 / Math.Sqrt((100 + Rs) ^ 2 + Xs ^ 2)
-                Dim Phase As Double = -Math.Atan2(Xs, 100 + Rs) * 180 / Math.PI
+                Dim Betrag As Double = 100 / Math.Sqrt((100 + R) ^ 2 + Xs ^ 2)
+                Dim Phase As Double = -Math.Atan2(Xs, 100 + R) * 180 / Math.PI
                 s.Append(CInt(Betrag * 10000)).Append(";"c).Append(CInt(Phase * 10))
             End If
             s.Append(vbCr)
