@@ -759,7 +759,7 @@ Partial Public Class Form1
     Private Sub Form1_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
         ' Layout is skipped until initialisation, because the size already changes while the form
         ' is built.
-        If initialisiert = True Then Platzierungen()
+        If initialisiert = True Then Grafik = Me.CreateGraphics() : Platzierungen()
     End Sub
 
     Private Sub PrintDocument1_PrintPage(ByVal sender As System.Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage

@@ -75,6 +75,7 @@ Public Class MenueTests
                 Dim Rechts As Integer = F.xRechts
                 F.Width += 200
                 Assert.Equal(Rechts + 200, F.xRechts)
+                Assert.True(F.Grafik.VisibleClipBounds.Right >= F.xRechts)
             End Sub)
     End Sub
 
