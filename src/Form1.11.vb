@@ -1007,13 +1007,13 @@ Partial Public Class Form1
             ' Projektname von Dateinamen abschneiden
             b = Len(Dateiname)
             ' Scans backward with 1-based Mid. After the loop, b is one less than the position of
-            ' the last "\", so Left gives the folder without the trailing "\". "C:\a\b.txt" leaves
-            ' b = 4 and Projektpfad "C:\a".
+            ' the last "\" or "/", so Left gives the folder without the trailing separator.
+            ' "C:\a\b.txt" leaves b = 4 and Projektpfad "C:\a", "/tmp/a/b.csv" gives "/tmp/a".
             Do
                 a = CChar(Mid(Dateiname, b))
                 b = b - 1
-            Loop Until a = "\" Or b = 0
-            If a = "\" Then Projektpfad = Microsoft.VisualBasic.Left(Dateiname, b) Else Projektpfad = ""
+            Loop Until a = "\" Or a = "/" Or b = 0
+            If a = "\" Or a = "/" Then Projektpfad = Microsoft.VisualBasic.Left(Dateiname, b) Else Projektpfad = ""
 
             KurvendateiSpeichern(Dateiname)
 

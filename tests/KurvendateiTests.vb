@@ -44,8 +44,10 @@ Public Class KurvendateiTests
             Assert.True(File.Exists(Datei))
             Auf(Sub() F.VerbindenMenuItem1.PerformClick())
 
-            Dim G = Programm.Starten()
+            ' The saved file's folder is kept at disconnect and the next start opens the dialog there.
+            Dim G = Programm.Starten(False)
             Assert.Null(MeldungBeantworten(Sub() G.DateiEinlesenMenuItem.PerformClick(), Datei:=Datei))
+            Assert.Equal(Path.GetDirectoryName(Datei), Auf(Function() G.OpenFileDialog1.InitialDirectory))
             Assert.True(Warten(Function() G.Text.EndsWith("zeige Datei  " & Datei)))
             Dim Nachher = Auf(Function() Stand(G))
             Assert.Equal(Vorher.Take(12), Nachher.Take(12))
