@@ -44,8 +44,6 @@ Module Analysator
     Private Modus As Integer = 2                        ' 2 Impedanz (BTA0), 4 Vierpol (BTA1)
     Private fStart As Integer = 1000000, fStop As Integer = 30000000
     Private Kabel As Integer, Laenge As Integer, Bank As Integer
-    Private BankStart(7) As Integer, BankStop(7) As Integer
-    Private BankX(7)() As Double                        ' Blindwiderstand je Punkt; R ist frequenzunabhängig
     Private Master As Integer
     Private ReadOnly Anfragen As New Queue(Of Boolean)
 
@@ -62,16 +60,6 @@ Module Analysator
                 Case "PORT" : Port = kv(1)
                 Case "AUS" : Aus = True
             End Select
-        Next
-
-        ' Speicherbänke 1 bis 7: beim Start gemessen, Bank k von k MHz bis 10·k MHz
-        For k As Integer = 1 To 7
-            BankStart(k) = k * 1000000
-            BankStop(k) = k * 10000000
-            ReDim BankX(k)(MaxPoint)
-            For i As Integer = 0 To MaxPoint
-                BankX(k)(i) = Blindwiderstand(Frequenz(BankStart(k), BankStop(k), i))
-            Next
         Next
 
         Master = posix_openpt(O_RDWR Or O_NOCTTY)
@@ -171,11 +159,12 @@ Module Analysator
     Private Function Datensatz() As String
         Dim s As New StringBuilder()
         Dim Sta As Integer = fStart, Stp As Integer = fStop
-        If Bank <> 0 Then Sta = BankStart(Bank) : Stp = BankStop(Bank)
+        ' Speicherbänke 1 bis 7: Bank k hält einen Sweep von k MHz bis 10·k MHz derselben Last
+        If Bank <> 0 Then Sta = Bank * 1000000 : Stp = Bank * 10000000
         s.Append(ChrW(12))
         s.Append(String.Join(";", "Analysator", Modus, CInt(UBatt * 100), Sta, Stp, Kabel, Laenge, Bank)).Append(vbCr)
         For i As Integer = 0 To MaxPoint
-            Dim Xs As Double = If(Bank <> 0, BankX(Bank)(i), Blindwiderstand(Frequenz(Sta, Stp, i)))
+            Dim Xs As Double = Blindwiderstand(Frequenz(Sta, Stp, i))
             If Modus = 2 Then
                 s.Append(CInt(R * 10)).Append(";"c).Append(CInt(Xs * 10))
             Else
