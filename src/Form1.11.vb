@@ -726,12 +726,13 @@ Partial Public Class Form1
 
         OpenFileDialog1.InitialDirectory = Projektpfad
         Dateiname = ""         'neuen Projekt-Namen initialisieren
-        ' Whether a file is read depends only on FileExists below, not on the dialog result.
-        OpenFileDialog1.ShowDialog()
+        ' A file is read only when the dialog is confirmed and the file exists. A cancelled
+        ' dialog keeps the name of the file read before.
+        Dim Bestaetigt As Boolean = (OpenFileDialog1.ShowDialog() = DialogResult.OK)
 
         Dateiname = OpenFileDialog1.FileName
 
-        If My.Computer.FileSystem.FileExists(Dateiname) Then
+        If Bestaetigt And My.Computer.FileSystem.FileExists(Dateiname) Then
 
 
             'Einlesevorgang -> Import -> Geräte-Parametrierung aus  KurvenDatei in den Parameterbaum
@@ -998,9 +999,8 @@ Partial Public Class Form1
         Dim b As Integer = 0
         Dim a As Char
 
-        SaveFileDialog1.ShowDialog()
-        ' An empty name means nothing is saved; the curve is redrawn either way.
-        If SaveFileDialog1.FileName <> "" Then
+        ' Only a confirmed dialog saves; the curve is redrawn either way.
+        If SaveFileDialog1.ShowDialog() = DialogResult.OK Then
 
             Dateiname = SaveFileDialog1.FileName
 

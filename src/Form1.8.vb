@@ -5,8 +5,8 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Fills entries 0 to maxxIndex inclusive. Nothing is computed for the Smith chart, so the
-    ''' arrays keep their previous content.
+    ''' Fills entries 0 to maxxIndex inclusive. Nothing is computed for the Smith chart or without a
+    ''' positive fStart, so the arrays keep their previous content.
     ''' </summary>
     Private Sub FrequenzachseBerechnen()
 
@@ -32,10 +32,11 @@ Partial Public Class Form1
         Dim wx2 As Integer
         Dim wanz As Integer
 
-        ' With fStart zero the ratio keeps its old value rather than dividing by zero.
+        ' With fStart zero the ratio keeps its old value rather than dividing by zero, and the
+        ' axis, which divides by fStart, keeps its previous content.
         If fStart > 0 Then fStopZufStart = fStop / fStart
 
-        If Darstellungsart <> 3 Then
+        If Darstellungsart <> 3 And fStart > 0 Then
             lg = Log10(fStopZufStart)             ' dekadischer Log, Basis fix auf 10
             ' lg is zero or negative when fStop <= fStart; the huge scale then pushes every tick
             ' after the first far beyond xRechts.

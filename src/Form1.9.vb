@@ -350,7 +350,7 @@ Partial Public Class Form1
         If e.KeyChar <> ControlChars.Cr Then Exit Sub
         'Wenn Taste <Return> gedrückt wurde, dann wird die Eingabe verarbeitet
 
-        txt1 = TextBox1.Lines(0)
+        txt1 = TextBox1.Text
         Dim ua As Integer = FrequenzLesen(txt1, 1)
         ' The start may not exceed the current stop or fall below fmin. The upper check comes
         ' first, so a value of 0 from a failed parse lands in the lower branch.
@@ -415,7 +415,7 @@ Partial Public Class Form1
 
         'Damit wird der Wert der Zeile 0 (es gibt eigentlich nur 1 Zeile) aus der Textbox
         'zugewiesen.
-        txt2 = TextBox2.Lines(0)
+        txt2 = TextBox2.Text
         Dim ux As Integer = FrequenzLesen(txt2, 2)
         ' The stop may not fall below fStart or exceed fmax, mirroring the start checks.
         If ux < fStart Then

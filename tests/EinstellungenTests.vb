@@ -19,6 +19,11 @@ Public Class EinstellungenTests
     <Fact>
     Public Sub ZuNiedrigeStartfrequenzFragtUndSendetMindestwert()
         Dim F = Geraet.Verbinden()
+        ' An empty box cannot be read, counts as too low and, answered No, keeps the start.
+        Dim Leer = MeldungBeantworten(Sub() Eingeben(F.TextBox1, ""), DialogResult.No)
+        Assert.StartsWith("Kann Eingabe nicht lesen.", Leer)
+        Assert.EndsWith("Wert zu niedrig!" & vbCrLf & "Auf Mindestwert einstellen?", Leer)
+        Auf(Sub() Assert.Equal("1000.000k", F.TextBox1.Text))
         Dim Meldung = MeldungBeantworten(Sub() Eingeben(F.TextBox1, "40k"), DialogResult.Yes)
         Assert.Equal("Wert zu niedrig!" & vbCrLf & "Auf Mindestwert einstellen?", Meldung)
         Geraet.NaechsterSatz(F, 2)
@@ -30,6 +35,10 @@ Public Class EinstellungenTests
         Dim F = Geraet.Verbinden()
         Dim Meldung = MeldungBeantworten(Sub() Eingeben(F.TextBox2, "200M"), DialogResult.No)
         Assert.Equal("Wert zu hoch!" & vbCrLf & "Auf Höchstwert einstellen?", Meldung)
+        Auf(Sub() Assert.Equal("30.000M", F.TextBox2.Text))
+        Dim Leer = MeldungBeantworten(Sub() Eingeben(F.TextBox2, ""), DialogResult.No)
+        Assert.StartsWith("Kann Eingabe nicht lesen.", Leer)
+        Assert.EndsWith("Wert zu niedrig!" & vbCrLf & "Auf Startfrequenz einstellen?", Leer)
         Auf(Sub() Assert.Equal("30.000M", F.TextBox2.Text))
         Auf(Sub() Eingeben(F.TextBox2, "10M"))
         Geraet.NaechsterSatz(F, 2)

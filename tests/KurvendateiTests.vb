@@ -64,22 +64,69 @@ Public Class KurvendateiTests
         End Try
     End Sub
 
+    ''' <summary>A whole curve file as the writer lays it out, each row holding Wert and -1.0.</summary>
+    Private Shared Function Kurve(Betriebsart As String, fStart As Integer, Wert As String) As List(Of String)
+        Dim Zeilen As New List(Of String) From {
+            "PELDERIX-VA_Mk3 - Kurvendatei", "maschinenlesbare Datei - keinesfalls Aenderungen vornehmen!",
+            "#12/16/2026 10:00:00;#MM/dd/yyyy hh:mm:ss#", "", "Betriebsart:;" & Betriebsart, "fStart:;" & fStart,
+            "fStop:;30000000", "", "Pkt.-Nr;Frequenz;real;imaginaer"}
+        For i = 0 To 266
+            Zeilen.Add(i & ";" & 1000000 + i & ";" & Wert & ";-1.0")
+        Next
+        Return Zeilen
+    End Function
+
     <Fact>
     Public Sub FremderKopfUndUnvollstaendigeDateiWerdenAbgewiesen()
         Dim F = Programm.Starten()
-        Dim Zeilen As New List(Of String) From {
-            "PELDERIX-VA_Mk3 - Kurvendatei", "maschinenlesbare Datei - keinesfalls Aenderungen vornehmen!",
-            "#12/16/2026 10:00:00;#MM/dd/yyyy hh:mm:ss#", "", "Betriebsart:;ZWEIPOL", "fStart:;1000000",
-            "fStop:;30000000", "", "Pkt.-Nr;Frequenz;real;imaginaer"}
-        For i = 0 To 265
-            Zeilen.Add(i & ";" & 1000000 + i & ";30.0;1.0")
-        Next
+        Dim Zeilen = Kurve("ZWEIPOL", 1000000, "30.0")
+        Zeilen.RemoveAt(Zeilen.Count - 1)
         File.WriteAllLines(Datei, Zeilen)
         Assert.Equal("Datei unvollständig!", MeldungBeantworten(Sub() F.DateiEinlesenMenuItem.PerformClick(), Datei:=Datei))
         Zeilen(0) = "Kurvendatei"
-        Zeilen.Add("266;1000266;30.0;1.0")
+        Zeilen.Add("266;1000266;30.0;-1.0")
         File.WriteAllLines(Datei, Zeilen)
         Assert.Equal("Dateiheader ist nicht in Ordnung!", MeldungBeantworten(Sub() F.DateiEinlesenMenuItem.PerformClick(), Datei:=Datei))
+    End Sub
+
+    <Fact>
+    Public Sub AbbrechenLiestUndSpeichertNichts()
+        Dim F = Programm.Starten()
+        Dim Zeilen = Kurve("ZWEIPOL", 1000000, "30.0")
+        File.WriteAllLines(Datei, Zeilen)
+        Assert.Null(MeldungBeantworten(Sub() F.DateiEinlesenMenuItem.PerformClick(), Datei:=Datei))
+        Auf(Sub() F.Wirkwiderstand(100) = 40)
+        Assert.Null(MeldungBeantworten(Sub() F.DateiEinlesenMenuItem.PerformClick()))
+        Assert.Null(MeldungBeantworten(Sub() F.KurveSpeichernUnterMenuItem.PerformClick()))
+        Auf(Sub()
+                Assert.Equal(40, F.Wirkwiderstand(100))
+                Assert.Equal(Datei, F.Dateiname)
+            End Sub)
+        Assert.Equal(Zeilen, File.ReadAllLines(Datei))
+    End Sub
+
+    ''' <summary>A zero resistance or amplitude lies on the bottom line, the trace and marker 1 alike.</summary>
+    <Theory>
+    <InlineData("ZWEIPOL")>
+    <InlineData("VIERPOL")>
+    Public Sub NullwerteLiegenAufDerGrundlinie(Betriebsart As String)
+        Dim F = Programm.Starten()
+        File.WriteAllLines(Datei, Kurve(Betriebsart, 1000000, "0"))
+        Assert.Null(MeldungBeantworten(Sub() F.DateiEinlesenMenuItem.PerformClick(), Datei:=Datei))
+        Assert.True(Warten(Function() F.Zweitbild))
+        Auf(Sub()
+                Assert.Equal(F.yUnten, If(Betriebsart = "ZWEIPOL", F.yRFeld, F.yAmplFeld)(F.FeldzeigerAlt, 100))
+                Assert.Equal(F.yUnten, F.yMaalt(1))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub StartfrequenzNullWirdGelesenUndGezeichnet()
+        Dim F = Programm.Starten()
+        File.WriteAllLines(Datei, Kurve("ZWEIPOL", 0, "30.0"))
+        Assert.Null(MeldungBeantworten(Sub() F.DateiEinlesenMenuItem.PerformClick(), Datei:=Datei))
+        Assert.True(Warten(Function() F.Zweitbild))
+        Auf(Sub() Assert.Equal(0, F.fStart))
     End Sub
 
     Private Class Naehe

@@ -94,9 +94,9 @@ Friend Module Programm
     ''' <summary>
     ''' Clicks through (Begin-invoked, so not waited for here) and answers the dialogs that the click
     ''' opens from a timer started before it: a file dialog gets the name Datei and its Save/Open
-    ''' button, a message box gets Antwort. Waits until the click's handler has returned, and gives
-    ''' the message boxes' texts joined by " | ", or Nothing if none came. Nachlauf: seconds to wait
-    ''' on for a box that a timer of the program opens later.
+    ''' button (Cancel where Datei is Nothing), a message box gets Antwort. Waits until the click's
+    ''' handler has returned, and gives the message boxes' texts joined by " | ", or Nothing if none
+    ''' came. Nachlauf: seconds to wait on for a box that a timer of the program opens later.
     ''' </summary>
     Public Function MeldungBeantworten(Klick As Action, Optional Antwort As DialogResult = DialogResult.OK,
                                        Optional Datei As String = Nothing, Optional Nachlauf As Double = 0) As String
@@ -112,6 +112,8 @@ Friend Module Programm
                                            If Feld IsNot Nothing AndAlso Fm.Visible Then
                                                Meldungen.Add(CStr(Feld.GetValue(Fm)))
                                                Fm.DialogResult = Antwort
+                                           ElseIf Fm.GetType().Name = "DialogForm" AndAlso Fm.Visible AndAlso Datei Is Nothing Then
+                                               Fm.CancelButton.PerformClick()
                                            ElseIf Fm.GetType().Name = "DialogForm" AndAlso Fm.Visible Then
                                                Fm.Controls.OfType(Of ComboBox).First(Function(C) C.DropDownStyle = ComboBoxStyle.DropDown).Text = Datei
                                                CType(Fm.AcceptButton, Button).PerformClick()
