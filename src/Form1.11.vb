@@ -898,10 +898,10 @@ Partial Public Class Form1
                                     HScrollBar2.Value = CInt(Marker2Rel * HScrollBar2.Maximum)
                                 Case "Marker 3:"
                                     Marker3Rel = CDbl(FileElement(2))
-                                    HScrollBar3.Value = CInt(Marker3Rel * HScrollBar2.Maximum)
+                                    HScrollBar3.Value = CInt(Marker3Rel * HScrollBar3.Maximum)
                                 Case "Marker 4:"
                                     Marker4Rel = CDbl(FileElement(2))
-                                    HScrollBar4.Value = CInt(Marker4Rel * HScrollBar2.Maximum)
+                                    HScrollBar4.Value = CInt(Marker4Rel * HScrollBar4.Maximum)
 
                                 ' Both spellings must match because, when Dezimalkomma is set, the
                                 ' separator replacement above also turns the dot in this column
@@ -980,6 +980,8 @@ Partial Public Class Form1
 
             Catch ex As Exception
                 MsgBox("Fehler beim Lesen!" + vbCrLf + ex.Message)
+            Finally
+                file.Close()
             End Try
 
         End If

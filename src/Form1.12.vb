@@ -217,7 +217,7 @@ Partial Public Class Form1
                     If Ports(k).StartsWith("/dev/") Then CommName = Ports(k)
                     ListBox1.Items.Add(CommName)
                     If CommName = PortName Then
-                        ListBox1.SelectedIndex = k
+                        ListBox1.SelectedIndex = ListBox1.Items.Count - 1
                     End If
                 End If
             Next

@@ -513,7 +513,7 @@ Partial Public Class Form1
         ' The start values of -3600 and 3600 are replaced by any phase inside that range.
         phimax = -3600
         phimin = 3600
-        For i = 1 To MaxPoint
+        For i = 0 To MaxPoint
             If VNAPhase(i) < phimin Then phimin = VNAPhase(i)
             If VNAPhase(i) > phimax Then phimax = VNAPhase(i)
         Next

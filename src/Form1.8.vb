@@ -709,8 +709,10 @@ Partial Public Class Form1
         '         r = Radius
         '         d = StiftDurchmesser
         '         sta, stp = Start- und Endwinkel
-        Grafik.DrawArc(New Pen(ZeichenFarbe, d), CType(x - r, Single), CType(y - r, Single), _
+        Using Stift As New Pen(ZeichenFarbe, d)
+            Grafik.DrawArc(Stift, CType(x - r, Single), CType(y - r, Single), _
                            CType(2 * r, Single), CType(2 * r, Single), -sta, sta - stp)
+        End Using
 
     End Sub
 
@@ -721,7 +723,9 @@ Partial Public Class Form1
                             ByVal r As Single, ByVal sta As Single, ByVal stp As Single)
         ' d = StiftDurchmesser
 
-        G.DrawArc(New Pen(Farbe, d), x - r, y - r, 2 * r, 2 * r, -sta, sta - stp)
+        Using Stift As New Pen(Farbe, d)
+            G.DrawArc(Stift, x - r, y - r, 2 * r, 2 * r, -sta, sta - stp)
+        End Using
 
     End Sub
 
