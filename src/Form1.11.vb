@@ -924,14 +924,18 @@ Partial Public Class Form1
                             ' any order. A number outside the array bounds throws.
                             Frequenz(k) = CInt(FileElement(2))
 
+                            ' Resistance and amplitude get the floor that received data has (0.1 and
+                            ' 0.0001), so that a zero from the file stays finite under Log10 and Atan.
                             If Betriebsart = 2 Then
 
                                 Wirkwiderstand(k) = CSng(FileElement(3))
+                                If Wirkwiderstand(k) < 0.1 Then Wirkwiderstand(k) = 0.1
                                 Blindwiderstand(k) = CSng(FileElement(4))
                                 ZweipolUmrechnen(k)   ' Für den aktuellen Messpunkt diverse Größen berechnen bzw. wandeln
 
                             Else
                                 Amplitude(k) = CSng(FileElement(3))
+                                If Amplitude(k) < 0.0001 Then Amplitude(k) = 0.0001
                                 VNAPhase(k) = CSng(FileElement(4))
                             End If
 

@@ -30,11 +30,9 @@ Partial Public Class Form1
                 Case 0
 
                     ' Y Wirkwiderstand zeichnen
-                    ' The 0.1 floor, as for the reactance below and the markers, keeps Log10 finite
-                    ' for a zero or negative resistance.
-                    y2 = yUnten - CInt(Log10(Max(Wirkwiderstand(i), 0.1)) * yScale)
+                    y2 = yUnten - CInt(Log10(Wirkwiderstand(i)) * yScale)
                     ' Pixel y grows downward, so yUnten is the larger bound and this clamp keeps
-                    ' the point inside the plot.
+                    ' the point inside the plot. Wirkwiderstand must be positive for Log10.
                     If y2 > yUnten Then y2 = yUnten Else If y2 < yOben Then y2 = yOben
                     yRFeld(FeldzeigerNeu, i) = y2
 
@@ -233,11 +231,11 @@ Partial Public Class Form1
                 Case 5
 
                     ' 72 dB span the plot height: 0 dB sits at yOben, -72 dB at yUnten, and -36 dB
-                    ' lands halfway. The floor of 0.0001, the device's smallest step (-80 dB),
-                    ' keeps Log10 finite for a zero amplitude, which then clamps to yUnten.
+                    ' lands halfway. Amplitude must be positive, because a zero makes Log10 return
+                    ' negative infinity, which CInt cannot convert.
                     yScale = (yUnten - yOben) / 72
 
-                    y1 = yOben - CInt(20 * Log10(Max(Amplitude(i), 0.0001)) * yScale)
+                    y1 = yOben - CInt(20 * Log10(Amplitude(i)) * yScale)
 
 
                     If y1 > yUnten Then y1 = yUnten Else If y1 < yOben Then y1 = yOben
@@ -546,8 +544,8 @@ Partial Public Class Form1
                         Wert1 = Amplitude(i1)                                   ' M = Nullpunkt
                         Wert2 = Amplitude(i1 + 1)                               ' +
                         AmplM(rang) = Wert1 + Rest * (Wert2 - Wert1)            ' Linear interpolieren und speichern
-                        ' Floored at 0.0001 (-80 dB) as the trace is; 0.5 gives about -6.0 dB.
-                        PegelM(rang) = 20 * Log10(Max(AmplM(rang), 0.0001))     ' Pegel Berechnen
+                        ' AmplM must be positive; 0.5 gives about -6.0 dB.
+                        PegelM(rang) = 20 * Log10(AmplM(rang))                  ' Pegel Berechnen
 
 
                         Wert1 = VNAPhase(i1)                                    ' M = Nullpunkt
