@@ -260,14 +260,18 @@ Partial Public Class Form1
 
                         '                         dunkelrot (dunkelgrün)
                         'alten Blindwiderstand in Grafik ausgeben---------von XP1,YP3 nach XP2,YP2
-                        G.DrawLine(New Pen(FarbeTiefRot, 0.7), XP1, YP3, XP2, YP2)
+                        Using Stift As New Pen(FarbeTiefRot, 0.7)
+                            G.DrawLine(Stift, XP1, YP3, XP2, YP2)
+                        End Using
 
                     End If
 
 
                     'aktuellen Wirkwiderstand in Grafik ausgeben-------  von XP1, YP0 nach XP2,YP1
 
-                    G.DrawLine(New Pen(Color.Blue, 0.7), XP1, YP0, XP2, YP1)
+                    Using Stift As New Pen(Color.Blue, 0.7)
+                        G.DrawLine(Stift, XP1, YP0, XP2, YP1)
+                    End Using
 
                     XP1 = XP2
 
@@ -291,7 +295,9 @@ Partial Public Class Form1
                 ' draws a segment.
                 If k Then
                     '                             blau
-                    G.DrawLine(New Pen(Color.Blue, 0.7), XP1, YP3, XP2, YP2)
+                    Using Stift As New Pen(Color.Blue, 0.7)
+                        G.DrawLine(Stift, XP1, YP3, XP2, YP2)
+                    End Using
                 End If
 
                 XP1 = XP2                                       ' aktuellen Nach alt-Wert übergeben
@@ -433,9 +439,11 @@ Partial Public Class Form1
 
 
                 '                                                               schwarz
-                G.DrawLine(New Pen(Color.Black, 0.35), LX, YM4, LXL, YM4m)
-                G.DrawLine(New Pen(Color.Black, 0.35), LXL, YM4m, LXR, YM4m)
-                G.DrawLine(New Pen(Color.Black, 0.35), LXR, YM4m, LX, YM4)
+                Using Stift As New Pen(Color.Black, 0.35)
+                    G.DrawLine(Stift, LX, YM4, LXL, YM4m)
+                    G.DrawLine(Stift, LXL, YM4m, LXR, YM4m)
+                    G.DrawLine(Stift, LXR, YM4m, LX, YM4)
+                End Using
 
                 ' The number is drawn only if it fits between the side edges and below the top
                 ' edge; otherwise only the triangle appears.
@@ -450,9 +458,11 @@ Partial Public Class Form1
                     If YM4m < DyOben Then YM4m = DyOben
 
                     '                                                               schwarz
-                    G.DrawLine(New Pen(Color.Black, 0.35), LX, YM4, LXL, YM4m)
-                    G.DrawLine(New Pen(Color.Black, 0.35), LXL, YM4m, LXR, YM4m)
-                    G.DrawLine(New Pen(Color.Black, 0.35), LXR, YM4m, LX, YM4)
+                    Using Stift As New Pen(Color.Black, 0.35)
+                        G.DrawLine(Stift, LX, YM4, LXL, YM4m)
+                        G.DrawLine(Stift, LXL, YM4m, LXR, YM4m)
+                        G.DrawLine(Stift, LXR, YM4m, LX, YM4)
+                    End Using
 
                     If LX - 1.5 > DxLinks And LX + 1.5 < DxRechts And YM4m - 0 - HeightofText > DyOben Then
                         G.DrawString(CStr(ym), Font10, Brushes.Black, LX, YM4m - 0, txtFormat)
@@ -475,9 +485,11 @@ Partial Public Class Form1
                 YM4m = YM4 - 2.25
 
 
-                G.DrawLine(New Pen(Color.Black, 0.35), LX, YM4, LXL, YM4m)
-                G.DrawLine(New Pen(Color.Black, 0.35), LXL, YM4m, LXR, YM4m)
-                G.DrawLine(New Pen(Color.Black, 0.35), LXR, YM4m, LX, YM4)
+                Using Stift As New Pen(Color.Black, 0.35)
+                    G.DrawLine(Stift, LX, YM4, LXL, YM4m)
+                    G.DrawLine(Stift, LXL, YM4m, LXR, YM4m)
+                    G.DrawLine(Stift, LXR, YM4m, LX, YM4)
+                End Using
 
 
                 G.DrawString(CStr(m), Font10, Brushes.Black, LX, YM4m - 0, txtFormat)
