@@ -505,6 +505,7 @@ Partial Public Class Form1
     ''' exceeds it by more than 2 or lies more than 270 below it, and the bottom likewise. New
     ''' limits are multiples of 180. For example, a highest phase of 95 gives a top of 180, and a
     ''' lowest phase of -100 gives a bottom of -180.
+    ''' Should both limits meet, the axis opens by 180 on the side of the phases.
     ''' </summary>
     Private Sub PhasenAchseSkalieren()
         Dim i As Int32
@@ -528,6 +529,11 @@ Partial Public Class Form1
             'neuen Phi_bot wählen
             dbl = phimin * EinsDurch180
             Phi_bot = 180 * Math.Floor(dbl)
+            PhasenachseBeschriften()
+        End If
+
+        If Phi_top = Phi_bot Then
+            If phimin > Phi_bot Then Phi_top += 180 Else Phi_bot -= 180
             PhasenachseBeschriften()
         End If
     End Sub

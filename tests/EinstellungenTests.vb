@@ -127,6 +127,18 @@ Public Class EinstellungenTests
             End Sub)
         Geraet.NaechsterSatz(F, 2)
         Auf(Sub() Assert.InRange(F.Wirkwiderstand(150), 29.95, 30.05))
+        ' A 50 nF series capacitor: all phases lie between 0.1 and 1.8 degrees, just above the
+        ' starting top of 0, and the axis opens up to 180 above them.
+        F = Geraet.Verbinden("R=0.1", "L=1e-12", "C=5e-8")
+        Auf(Sub() F.VNA_LinMenuItem.PerformClick())
+        Geraet.NaechsterSatz(F, 2)
+        Auf(Sub()
+                Assert.InRange(F.VNAPhase(0), 1.7, 1.9)
+                Assert.InRange(F.VNAPhase(266), 0.05, 0.15)
+                Assert.Equal(180, F.Phi_top)
+                Assert.Equal(0, F.Phi_bot)
+                Assert.InRange(F.yPhiNull - F.VNAPhase(0) * F.VNAPhiScale, F.yOben + 1, F.yUnten - 1)
+            End Sub)
     End Sub
 
     <Fact>
