@@ -94,16 +94,16 @@ Partial Public Class Form1
         RLine(0) = 1
         RLine(1) = 2
         RLine(2) = 5
-        RLine(3) = PORTWAIT
+        RLine(3) = 10
         RLine(4) = 20
-        RLine(5) = Z0
+        RLine(5) = 50
         RLine(6) = 100
         RLine(7) = 200
         RLine(8) = 500
         RLine(9) = 1000
-        RLine(PORTWAIT) = 2000
-        RLine(BLUETOOTHPRUEFEN) = 5000
-        RLine(BLUETOOTH_BETRIEB) = 10000
+        RLine(10) = 2000
+        RLine(11) = 5000
+        RLine(12) = 10000
 
         '   SWR Punkte
         SWRTab(0) = Format(1.0#, "0.0")
@@ -117,9 +117,9 @@ Partial Public Class Form1
         SWRTab(7) = Format(3.0#, "0.0")
         SWRTab(8) = Format(4.0#, "0.0")
         SWRTab(9) = Format(6.0#, "0.0")
-        SWRTab(PORTWAIT) = "10"
-        SWRTab(BLUETOOTHPRUEFEN) = "15"
-        SWRTab(BLUETOOTH_BETRIEB) = "24"
+        SWRTab(10) = "10"
+        SWRTab(11) = "15"
+        SWRTab(12) = "24"
         SWRTab(13) = "40"
         SWRTab(14) = "100"
         SWRTab(15) = "1000"
@@ -143,7 +143,7 @@ Partial Public Class Form1
         X1(6) = 400.0
         X1(7) = 1000.0
 
-        xMalt(1) = Z0
+        xMalt(1) = 50
         xMalt(2) = 100
         xMalt(3) = 150
         xMalt(4) = 200
@@ -152,7 +152,7 @@ Partial Public Class Form1
         ' ticks never see empty tables.
         initialisiert = True
         Timer1Zeiger = 0
-        Timer1.Interval = Z0
+        Timer1.Interval = 50
         Timer1.Start()
 
     End Sub

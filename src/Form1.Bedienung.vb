@@ -775,11 +775,11 @@ Partial Public Class Form1
         Dx0 = 0 ' Ränder
         Dy0 = 0
 
-        ' Portrait paper is rotated by DxFreiSmith, which is 90 degrees. The clip bounds are read
+        ' Portrait paper is rotated by 90 degrees. The clip bounds are read
         ' again so width and height swap. The visible area then lies at negative y, which Dy0
         ' offsets.
         If DBreite < DHoehe Then '---- Hochkant: Drehe 90 Grad
-            G.RotateTransform(DxFreiSmith)
+            G.RotateTransform(90)
             DBreite = G.VisibleClipBounds.Width
             DHoehe = G.VisibleClipBounds.Height
             ' Papier links unten wird neuer Breiten-Nullpunkt

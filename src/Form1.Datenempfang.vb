@@ -475,7 +475,7 @@ Partial Public Class Form1
                                     Datenzeiger = 1
                                 End If
                         End Select
-                    ElseIf AscW(b) = BLUETOOTH_BETRIEB Then
+                    ElseIf AscW(b) = 12 Then
                         Datenzeiger = 2
                         Zeilenbuffer = ""
                     End If
@@ -483,7 +483,7 @@ Partial Public Class Form1
                     ' Code 12 starts a record. The identification is requested with "CON05", and
                     ' the phase axis and sweep ratio get their starting values before any field
                     ' arrives.
-                    If AscW(Zeichenfeld(i)) = BLUETOOTH_BETRIEB Then ' Bluetooth
+                    If AscW(Zeichenfeld(i)) = 12 Then
                         SerialPort1.Write("CON05" + vbCr) 'Sendekennung abfragen
                         Phi_top = 0
                         Phi_bot = -270

@@ -244,9 +244,9 @@ Partial Public Class Form1
 
                 ywLinks = xLinks - 3         ' x-Koordinate für Text
                 ywRechts = xRechts + 4
-                ' BLUETOOTH_BETRIEB is 12, so RLine needs 13 entries. All must be positive,
+                ' RLine needs 13 entries. All must be positive,
                 ' because Log10(0) is negative infinity and the Integer conversion throws.
-                For i_ = 0 To BLUETOOTH_BETRIEB
+                For i_ = 0 To 12
                     wc = RLine(i_)
                     wtext = CType(wc, String)
                     wyLinePix = Log10(wc) * yScale
@@ -266,7 +266,7 @@ Partial Public Class Form1
                 txtFormat.Alignment = StringAlignment.Center
                 txtFormat.LineAlignment = StringAlignment.Far
                 ywLinks = xLinks + CType((xRechts - xLinks) / 2, Integer)
-                wYO = yOben - PORTWAIT
+                wYO = yOben - 10
                 Grafik.DrawString("Wirk- & Blindwiderstand als Funktion der Frequenz", Font10F, _
                                   Brushes.Black, ywLinks, wYO, txtFormat)
 
@@ -277,10 +277,10 @@ Partial Public Class Form1
                 ' VB names ignore case, so wy and wY are one variable; the captions below are
                 ' offset by the width of "10000" plus 3 px.
                 wY = CType(whalb.Width, Integer) + 3
-                Grafik.DrawString("Rs / Ohm", Font10, Brushes.Blue, xLinks - wy, yOben - PORTWAIT, txtFormat)
+                Grafik.DrawString("Rs / Ohm", Font10, Brushes.Blue, xLinks - wy, yOben - 10, txtFormat)
                 ' Text linksbündig:
                 txtFormat.Alignment = StringAlignment.Far
-                Grafik.DrawString("|Xs| / Ohm", Font10, Brushes.Crimson, xRechts + wy, yOben - PORTWAIT, txtFormat)
+                Grafik.DrawString("|Xs| / Ohm", Font10, Brushes.Crimson, xRechts + wy, yOben - 10, txtFormat)
 
             Case 1
 
@@ -291,7 +291,7 @@ Partial Public Class Form1
                 yScale = yLaenge / 4           ' pro Dekade
 
                 ywLinks = xLinks - 3         ' x-Koordinate für Text
-                For i_ = 0 To BLUETOOTH_BETRIEB
+                For i_ = 0 To 12
                     wc = RLine(i_)
                     wtext = CType(wc, String)
                     wyLinePix = Log10(wc) * yScale
@@ -316,7 +316,7 @@ Partial Public Class Form1
                 txtFormat.Alignment = StringAlignment.Center
                 txtFormat.LineAlignment = StringAlignment.Far
                 ywLinks = xLinks + CType((xRechts - xLinks) / 2, Integer)
-                wYO = yOben - PORTWAIT
+                wYO = yOben - 10
                 Grafik.DrawString("Scheinwiderstand & Phasenwinkel als Funktion der Frequenz", Font10F, _
                                   Brushes.Black, ywLinks, wYO, txtFormat)
 
@@ -349,7 +349,7 @@ Partial Public Class Form1
                 txtFormat.Alignment = StringAlignment.Center
                 txtFormat.LineAlignment = StringAlignment.Far
                 ywLinks = xLinks + CType((xRechts - xLinks) / 2, Integer)
-                wYO = yOben - PORTWAIT
+                wYO = yOben - 10
                 Grafik.DrawString("Stehwellenverhältnis als Funktion der Frequenz", Font10F, _
                                   Brushes.Black, ywLinks, wYO, txtFormat)
 
@@ -365,7 +365,7 @@ Partial Public Class Form1
                 txtFormat.Alignment = StringAlignment.Center
                 txtFormat.LineAlignment = StringAlignment.Far
                 ywLinks = xLinks + CType((xRechts - xLinks) / 2, Integer)
-                wYO = yOben - PORTWAIT
+                wYO = yOben - 10
                 Grafik.DrawString("Amplitudenverhältnis und Phasendrehung als Funktion der Frequenz", Font10F, _
                                   Brushes.Black, ywLinks, wYO, txtFormat)
                 ' Text rechtsbündig:
@@ -389,7 +389,7 @@ Partial Public Class Form1
 
                 ywLinks = xLinks - 3         ' x-Koordinate für Text
                 ' Eleven labels, 0.0 to 1.0; 1.0 lies at yUnten - yLaenge.
-                For i_ = 0 To PORTWAIT
+                For i_ = 0 To 10
                     wtext = Format(0.1 * i_, "0.0")
                     wY = CType(i_ * yScale, Integer)
                     wYO = yUnten - wY
@@ -404,7 +404,7 @@ Partial Public Class Form1
                 txtFormat.Alignment = StringAlignment.Center
                 txtFormat.LineAlignment = StringAlignment.Far
                 ywLinks = xLinks + CType((xRechts - xLinks) / 2, Integer)
-                wYO = yOben - PORTWAIT
+                wYO = yOben - 10
                 Grafik.DrawString("Dämpfung und Phasendrehung als Funktion der Frequenz", Font10F, _
                                   Brushes.Black, ywLinks, wYO, txtFormat)
                 ' Text rechtsbündig:
@@ -428,9 +428,9 @@ Partial Public Class Form1
                 yScale = (yUnten - yOben) / 12
 
                 ywLinks = xLinks - 3         ' x-Koordinate für Text
-                For i_ = 0 To BLUETOOTH_BETRIEB
+                For i_ = 0 To 12
                     ' -72 dB at i = 0 up to 0 dB at i = 12, in steps of 6 dB.
-                    wtext = CType(6 * (i_ - BLUETOOTH_BETRIEB), String)
+                    wtext = CType(6 * (i_ - 12), String)
                     wY = CType(i_ * yScale, Integer)
                     wYO = yUnten - wY
                     Grafik.DrawString(wtext, Font8, Brushes.Blue, ywLinks, wYO, txtFormat)
@@ -484,7 +484,7 @@ Partial Public Class Form1
             yScale = 0.25 * (yUnten - yOben)           ' pro Dekade
 
             ' Starts at 1, so RLine(0) gets a label but no grid line.
-            For i_ = 1 To BLUETOOTH_BETRIEB
+            For i_ = 1 To 12
                 wY = RLine(i_)
                 wyLinePix = Log10(wY) * yScale
                 ywkurz = CType(wyLinePix, Integer)
@@ -514,7 +514,7 @@ Partial Public Class Form1
             ' Amplitudenverhältnis:  lin. Achse
             ' 0.1 - 0.2 - 0.3 ......
             yScale = (yUnten - yOben) / 10      ' 10 gezaehlt, beschriftet
-            For i_ = 0 To PORTWAIT
+            For i_ = 0 To 10
                 ywkurz = CType(i_ * yScale, Integer)
                 ywLinks = yUnten - ywkurz
                 ' Black at 0.0, 0.5 and 1.0.
@@ -526,7 +526,7 @@ Partial Public Class Form1
             Next
         ElseIf Darstellungsart = 5 Then
             yScale = (yUnten - yOben) / 12      '12 Stufen, beschriftet
-            For i_ = 0 To BLUETOOTH_BETRIEB
+            For i_ = 0 To 12
                 ywkurz = CType(i_ * yScale, Integer)
                 ywLinks = yUnten - ywkurz
                 ' Black at -60, -30 and 0 dB.
@@ -590,7 +590,7 @@ Partial Public Class Form1
                 Kreisbogen(FarbeLeichtLila, 1, xMitte - Smith_r, yMitte - wr, wr, phiStart, phiEnd)
             Next
             ' ind. Blindw. 4 ...0
-            phiStart = DxFreiSmith                        ' 6 h
+            phiStart = 90                        ' 6 h
             For i_ = 0 To 7               '- 0.2, -0.5, -1, -2, -4, -10, -50
                 If i_ = 0 Then
                     B1 = -0.2
@@ -644,10 +644,10 @@ Partial Public Class Form1
                 ' The angle is that of the reflection coefficient (jX - 50)/(jX + 50), which is
                 ' where this reactance circle meets the outer circle; 50 and 2500 are Z0 and Z0
                 ' squared written out. Example: X1 = 50 gives 90 degrees, a label straight above
-                ' the centre. The label sits 16 px beyond the rim horizontally and PORTWAIT (10)
+                ' the centre. The label sits 16 px beyond the rim horizontally and 10
                 ' px vertically.
                 wxx = xMitte + CInt((Smith_r + 16) * Cos(wWinkel))
-                wyy = yMitte - CInt((Smith_r + PORTWAIT) * Sin(wWinkel))
+                wyy = yMitte - CInt((Smith_r + 10) * Sin(wWinkel))
 
                 Kreisbogen(FarbeLeichtRot, 1, xMitte + Smith_r, yMitte - wr, wr, phiStart, phiEnd)
 
@@ -655,7 +655,7 @@ Partial Public Class Form1
             Next
 
             ' 2. Blindwiderstandskreise, -j_
-            phiStart = DxFreiSmith                        ' rechts=6 h-Winkel
+            phiStart = 90                        ' rechts=6 h-Winkel
             For i_ = 0 To 7
                 ' For positive X1 this radius is negative, so yMitte - wr puts the centre below
                 ' the axis, and Abs(wr) is passed as the radius when drawing.
@@ -665,7 +665,7 @@ Partial Public Class Form1
                 'calculate where to print the value of the angle
                 wWinkel = Atan2(2 * -X1(i_) * 50, X1(i_) ^ 2 - 2500)
                 wxx = xMitte + CInt((Smith_r + 18) * Cos(wWinkel))
-                wyy = yMitte - CInt((Smith_r + PORTWAIT) * Sin(wWinkel))
+                wyy = yMitte - CInt((Smith_r + 10) * Sin(wWinkel))
 
                 ' to calculate last angle of the segment
                 phiEnd = 360 + phiStart - 2 * Gradmass * Atan2(Smith_r, wr)
@@ -689,7 +689,7 @@ Partial Public Class Form1
             Grafik.DrawString("Unendlich", Font8, Brushes.Black, xMitte + Smith_r + 4, yMitte, txtFormat)
             txtFormat.Alignment = StringAlignment.Center
             txtFormat.LineAlignment = StringAlignment.Near
-            Grafik.FillRectangle(FuellFarbeLeinwand, xMitte - 8, yMitte + 6, 16, BLUETOOTHPRUEFEN)
+            Grafik.FillRectangle(FuellFarbeLeinwand, xMitte - 8, yMitte + 6, 16, 11)
             Grafik.DrawString("50", Font8, Brushes.Black, xMitte, yMitte + 5, txtFormat)
 
             ' Kreisbogen, grau, Uebergabe: Farbe, Stiftdicke, XM, YM, r, Startwinkel, Endwinkel

@@ -51,7 +51,7 @@ Partial Public Class Form1
         If Darstellungsart = 0 Or Darstellungsart = 1 Then
             'LogSkalenfaktor:
             DyScale = (DyUnten - DyOben) / 4
-            For i = 1 To BLUETOOTH_BETRIEB
+            For i = 1 To 12
                 RLevel = RLine(i)
                 ' Four decades fill the height: y = log10(R) * height/4 above DyUnten. Example: a
                 ' height of 160 gives DyScale 40, so R = 100 lies 80 above the bottom and R = 1
@@ -74,7 +74,7 @@ Partial Public Class Form1
                 ' DSWRLine already holds absolute y positions, so unlike the other views it is not
                 ' subtracted from DyUnten.
                 Dy = DSWRLine(i)
-                If (i = 3 Or i = 7 Or i = PORTWAIT) Then
+                If (i = 3 Or i = 7 Or i = 10) Then
                     G.DrawLine(New Pen(Color.Gray, 0.35), DxLinks, Dy, DxRechts, Dy)
                 Else
                     G.DrawLine(New Pen(Color.Gray, 0.18), DxLinks, Dy, DxRechts, Dy)
@@ -83,10 +83,10 @@ Partial Public Class Form1
         ElseIf (Darstellungsart = 4) Then
             DyScale = (DyUnten - DyOben) / 10
             'waagerechte Hilfslinien
-            For i = 0 To PORTWAIT
+            For i = 0 To 10
                 Dy = i * DyScale
                 Dyy = DyUnten - Dy 'Einrücken der Linie Darstellungsart 1-3
-                If (i = 0 Or i = 5 Or i = PORTWAIT) Then
+                If (i = 0 Or i = 5 Or i = 10) Then
                     G.DrawLine(New Pen(Color.Gray, 0.35), DxLinks, Dyy, DxRechts, Dyy)
                 Else
                     G.DrawLine(New Pen(Color.Gray, 0.18), DxLinks, Dyy, DxRechts, Dyy)
@@ -95,10 +95,10 @@ Partial Public Class Form1
         ElseIf (Darstellungsart = 5) Then
             DyScale = (DyUnten - DyOben) / 12
             'waagerechte Hilfslinien
-            For i = 0 To BLUETOOTH_BETRIEB
+            For i = 0 To 12
                 Dy = i * DyScale
                 Dyy = DyUnten - Dy 'Einrücken der Linie Darstellungsart 1-3
-                If (i = 2 Or i = 7 Or i = BLUETOOTH_BETRIEB) Then
+                If (i = 2 Or i = 7 Or i = 12) Then
                     G.DrawLine(New Pen(Color.Gray, 0.35), DxLinks, Dyy, DxRechts, Dyy)
                 Else
                     G.DrawLine(New Pen(Color.Gray, 0.18), DxLinks, Dyy, DxRechts, Dyy)
@@ -145,7 +145,7 @@ Partial Public Class Form1
                 'Kreisbogen zeichnen
                 DKreisbogen(G, FarbeLeichtLila, 0.18, x, y, dx, phiStart, phiEnd)
             Next i
-            phiStart = DxFreiSmith
+            phiStart = 90
             For i = 0 To 7
                 B1 = 1 / -X1(i)
                 dx = DSmith_r * Math.Abs(B1) / 0.02F
@@ -201,7 +201,7 @@ Partial Public Class Form1
                 DKreisbogen(G, FarbeLeichtRot, 0.18, S, y1, dx, phiStart, phiEnd)
                 G.DrawString(MT, Font8, Brushes.Black, xBeschriftung, y, TxtFormat)
             Next i
-            phiStart = DxFreiSmith
+            phiStart = 90
             For i = 0 To 7
                 ' dx is negative here, so the centre y1 lies below the axis. That is why the
                 ' radius passed to DKreisbogen uses Math.Abs(dx).
@@ -329,7 +329,7 @@ Partial Public Class Form1
                 x = DxLinks - 1
                 xpos = DxRechts + 1
                 'Rs
-                For j = 0 To BLUETOOTH_BETRIEB
+                For j = 0 To 12
                     RLevel = RLine(j)
                     s = CStr(RLevel)
                     y0 = Math.Log10(RLevel) * DyScale
@@ -351,7 +351,7 @@ Partial Public Class Form1
                 DyScale = (DyUnten - DyOben) / 4
                 x = DxLinks - 1
                 'Z in Ohm
-                For j = 0 To BLUETOOTH_BETRIEB
+                For j = 0 To 12
                     RLevel = RLine(j)
                     s = CStr(RLevel)
                     y0 = Math.Log10(RLevel) * DyScale
@@ -395,7 +395,7 @@ Partial Public Class Form1
                 'Skalenfaktor
                 DyScale = (DyUnten - DyOben) / 10
                 x = DxLinks - 1
-                For j = 0 To PORTWAIT
+                For j = 0 To 10
                     ' Ten divisions of 0.1 each, so j = 5 reads 0.5 at mid height.
                     s = VB.Format(0.1 * j, "0.0")
                     yPos = j * DyScale
@@ -414,10 +414,10 @@ Partial Public Class Form1
                 'Skalenfaktor
                 DyScale = (DyUnten - DyOben) / 12
                 x = DxLinks - 1
-                For j = 0 To BLUETOOTH_BETRIEB
-                    ' The line at j = BLUETOOTH_BETRIEB is labelled 0, and each line below it
+                For j = 0 To 12
+                    ' The line at j = 12 is labelled 0, and each line below it
                     ' reads 6 dB lower.
-                    s = CStr(6 * (j - BLUETOOTH_BETRIEB))
+                    s = CStr(6 * (j - 12))
                     yPos = j * DyScale
                     y = DyUnten - yPos
                     G.DrawString(s, Font10, Brushes.Blue, x, y, TxtFormat)

@@ -678,7 +678,7 @@ Partial Public Class Form1
                 ListBox1.Items.Clear()          ' ComboBox der Schnittstellen-Liste löschen
                 ListBox1.Show()
                 Timer1Zeiger = 1
-                Timer1.Interval = Z0
+                Timer1.Interval = 50
                 Timer1.Start()
 
             Else            'keine Schnittstelle zu verwenden (vorhanden)
@@ -982,7 +982,7 @@ Partial Public Class Form1
                         MarkerFokus = 0
                         ' Value 6 also selects the file-name heading when printing.
                         Timer1Zeiger = 6          ' Marker verschieben,  jedoch keine Markercursor aufzeichnen, wenn nicht gewünscht
-                        Timer1.Interval = Z0
+                        Timer1.Interval = 50
                         Timer1.Start()
 
                     Else

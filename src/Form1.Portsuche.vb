@@ -297,8 +297,7 @@ Partial Public Class Form1
                     sichtbareZeilenzahl = CInt(Rechteck.Height / ListBox1.ItemHeight)
                     If ListBox1.Items.Count > sichtbareZeilenzahl Then ListBox1.TopIndex = ListBox1.Items.Count - sichtbareZeilenzahl
                     Timer1Zeiger = 2
-                    ' Z0 is 50, so this wait is 50 ms.
-                    Timer1.Interval = Z0   'Wellenlaufzeit (5m) plus 3*T-Total
+                    Timer1.Interval = 50   'Wellenlaufzeit (5m) plus 3*T-Total
                     Timer1.Start()
                 Else
                     ListBox1.Items.Add("kein COM-Port")
@@ -331,7 +330,7 @@ Partial Public Class Form1
                     If PortZeiger < Ports.Length - 1 Then       'wenn noch Ports im Angebot sind
                         PortZeiger = PortZeiger + 1               'nächsten Port aufreihen
                         Timer1Zeiger = 1
-                        Timer1.Interval = Z0                'kurzen Moment auf Laufzeit warten 
+                        Timer1.Interval = 50                'kurzen Moment auf Laufzeit warten 
                         Timer1.Start()
                     End If
                 End Try
@@ -409,7 +408,7 @@ Partial Public Class Form1
 
                     ' After 50 ms, state 5 hands over to DatenVerarbeiten.
                     Timer1Zeiger = 5
-                    Timer1.Interval = Z0                    'kurzen Moment auf Laufzeit warten 
+                    Timer1.Interval = 50                    'kurzen Moment auf Laufzeit warten 
                     Timer1.Start()
                 Else                                'kein display gefunden; bisher probierten Port inc und Port zeiger anpassen
                     SerialPort1.Close()
@@ -422,7 +421,7 @@ Partial Public Class Form1
                         PortZeiger = PortZeiger + 1         'bedingt INC
                         If PortZeiger > Ports.Length - 1 Then PortZeiger = 0
                         Timer1Zeiger = 1
-                        Timer1.Interval = Z0                'kurzen Moment auf Laufzeit warten 'immer nach ersten Open
+                        Timer1.Interval = 50                'kurzen Moment auf Laufzeit warten 'immer nach ersten Open
                         Timer1.Start()                      'nächsten Port untersuchen
                     Else
                         ListBox1.Items.Clear()
