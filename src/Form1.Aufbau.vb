@@ -553,10 +553,10 @@ Partial Public Class Form1
                 ' as the new maximum.
                 If MaxPoint <= HScrollBar1.Maximum Then
                     ' beide Werte anpassen
-                    HScrollBar1.Value = Marker1Rel * 266
-                    HScrollBar2.Value = Marker2Rel * 266
-                    HScrollBar3.Value = Marker3Rel * 266
-                    HScrollBar4.Value = Marker4Rel * 266
+                    HScrollBar1.Value = Marker1Rel * MaxPoint
+                    HScrollBar2.Value = Marker2Rel * MaxPoint
+                    HScrollBar3.Value = Marker3Rel * MaxPoint
+                    HScrollBar4.Value = Marker4Rel * MaxPoint
 
                     HScrollBar1.Maximum = MaxPoint
                     HScrollBar2.Maximum = MaxPoint
@@ -570,10 +570,10 @@ Partial Public Class Form1
                     HScrollBar4.Maximum = MaxPoint
 
 
-                    HScrollBar1.Value = Marker1Rel * 266
-                    HScrollBar2.Value = Marker2Rel * 266
-                    HScrollBar3.Value = Marker3Rel * 266
-                    HScrollBar4.Value = Marker4Rel * 266
+                    HScrollBar1.Value = Marker1Rel * MaxPoint
+                    HScrollBar2.Value = Marker2Rel * MaxPoint
+                    HScrollBar3.Value = Marker3Rel * MaxPoint
+                    HScrollBar4.Value = Marker4Rel * MaxPoint
                 End If
 
             End If

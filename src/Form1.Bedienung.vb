@@ -161,7 +161,7 @@ Partial Public Class Form1
         Dim i As Integer
         Dim dx As Integer, dxMin As Double
         Dim h As Integer, ua As Integer, ub As Integer
-        Dim dxy(266) As Double
+        Dim dxy(MaxPoint) As Double
 
 
         ' Only MarkerFokus from the last MouseDown decides which marker follows the cursor. No

@@ -551,13 +551,13 @@ Partial Public Class Form1
         Phase(SatzNr) = Atan(Blindwiderstand(SatzNr) / Wirkwiderstand(SatzNr))  'Phasenwinkel von R
 
         'Anpassung auf 50 Ohm; 
-        reind = Wirkwiderstand(SatzNr) ^ 2 - 50 ^ 2 + Blindwiderstand(SatzNr) ^ 2
-        rein = (Wirkwiderstand(SatzNr) + 50) ^ 2 + Blindwiderstand(SatzNr) ^ 2
+        reind = Wirkwiderstand(SatzNr) ^ 2 - Z0 ^ 2 + Blindwiderstand(SatzNr) ^ 2
+        rein = (Wirkwiderstand(SatzNr) + Z0) ^ 2 + Blindwiderstand(SatzNr) ^ 2
         ' nenner ends up holding the real part and tge the imaginary part of (Z - 50) / (Z + 50),
         ' both over the common denominator rein. Example: R = 25, X = 0 gives (625 - 2500) / 5625
         ' = -0.333, so r_Betr = 0.333 and SWR = 1.333 / 0.667 = 2.0.
         nenner = reind / rein
-        reind = 100 * Blindwiderstand(SatzNr)
+        reind = 2 * Z0 * Blindwiderstand(SatzNr)
         tge = reind / rein
 
         r_Betr(SatzNr) = Sqrt(nenner ^ 2 + tge ^ 2)

@@ -48,8 +48,8 @@ Partial Public Class Form1
                 DxScale = 2000000                 ' Wert 2Mill für dekadischen
             End If
 
-            xZoom = xLaenge / 266
-            DxZoom = DxLaenge / 266
+            xZoom = xLaenge / MaxPoint
+            DxZoom = DxLaenge / MaxPoint
             ' A span over one decade gets a tick at each leading digit 1..9; otherwise a finer
             ' step is searched for.
             If lg > 1 Then
@@ -640,12 +640,11 @@ Partial Public Class Form1
                 wstx = "j " & Format(X1(i_), "0.#")
 
                 'calculate where to print the value of the angle
-                wWinkel = Atan2(2 * X1(i_) * 50, X1(i_) ^ 2 - 2500)
+                wWinkel = Atan2(2 * X1(i_) * Z0, X1(i_) ^ 2 - Z0 ^ 2)
                 ' The angle is that of the reflection coefficient (jX - 50)/(jX + 50), which is
-                ' where this reactance circle meets the outer circle; 50 and 2500 are Z0 and Z0
-                ' squared written out. Example: X1 = 50 gives 90 degrees, a label straight above
-                ' the centre. The label sits 16 px beyond the rim horizontally and 10
-                ' px vertically.
+                ' where this reactance circle meets the outer circle. Example: X1 = 50 gives 90
+                ' degrees, a label straight above the centre. The label sits 16 px beyond the rim
+                ' horizontally and 10 px vertically.
                 wxx = xMitte + CInt((Smith_r + 16) * Cos(wWinkel))
                 wyy = yMitte - CInt((Smith_r + 10) * Sin(wWinkel))
 
@@ -663,7 +662,7 @@ Partial Public Class Form1
                 wstx = "-j " & Format(X1(i_), "0.#")
 
                 'calculate where to print the value of the angle
-                wWinkel = Atan2(2 * -X1(i_) * 50, X1(i_) ^ 2 - 2500)
+                wWinkel = Atan2(2 * -X1(i_) * Z0, X1(i_) ^ 2 - Z0 ^ 2)
                 wxx = xMitte + CInt((Smith_r + 18) * Cos(wWinkel))
                 wyy = yMitte - CInt((Smith_r + 10) * Sin(wWinkel))
 

@@ -114,7 +114,7 @@ Partial Public Class Form1
                 G1 = 1 / R1(i)
                 ' The centre moves right by its own radius, so each circle keeps its left edge at
                 ' DxMitte - DSmith_r. The label is placed at the lowest point of the circle.
-                dx = DSmith_r * G0 / (G1 + 0.02F)
+                dx = DSmith_r * G0 / (G1 + G0)
                 x = DxMitte - (DSmith_r - dx)
                 y1 = Dy0 + DyMitte
                 y = Dy0 + DyMitte + dx
@@ -134,9 +134,9 @@ Partial Public Class Form1
             phiStart = 270
             For i = 0 To 7
                 B1 = 1 / X1(i)
-                ' B1 / 0.02 equals 50 / X1(i), so these arcs have the same radii as the reactance
+                ' B1 / G0 equals Z0 / X1(i), so these arcs have the same radii as the reactance
                 ' arcs but are centred on the left edge.
-                dx = DSmith_r * B1 / 0.02F
+                dx = DSmith_r * B1 / G0
                 x = DxMitte - DSmith_r
                 y = Dy0 + DyMitte - dx
                 ' The sweep is twice atan2(DSmith_r, dx), so the arc stops where it meets the
@@ -148,7 +148,7 @@ Partial Public Class Form1
             phiStart = 90
             For i = 0 To 7
                 B1 = 1 / -X1(i)
-                dx = DSmith_r * Math.Abs(B1) / 0.02F
+                dx = DSmith_r * Math.Abs(B1) / G0
                 x = DxMitte - DSmith_r
                 y = Dy0 + DyMitte + dx
                 phiEnd = phiStart - CSng(2 * Gradmass * Math.Atan2(DSmith_r, dx))
@@ -161,7 +161,7 @@ Partial Public Class Form1
                 ' rest of the outer radius, so every circle touches the infinity point. Example: R
                 ' = 50 gives half the outer radius, so that circle passes through the 50 Ohm
                 ' centre. R = 0 gives the outer circle itself.
-                dx = DSmith_r * 50 / (R1(i) + 50)
+                dx = DSmith_r * Z0 / (R1(i) + Z0)
                 x = DxMitte + (DSmith_r - dx)
                 y1 = Dy0 + DyMitte
                 y = Dy0 + DyMitte + dx
@@ -182,7 +182,7 @@ Partial Public Class Form1
                 ' above the infinity point on the right edge. Example: X = 50 gives radius
                 ' DSmith_r, so the arc runs from the right edge to the top of the outer circle.
                 ' X1(i) must be nonzero.
-                dx = DSmith_r * 50 / X1(i)
+                dx = DSmith_r * Z0 / X1(i)
                 phiEnd = phiStart - CSng(2 * Gradmass * Math.Atan2(DSmith_r, dx))
                 'Text:
                 MT = "j " & VB.Format(X1(i), "0.#")
@@ -192,7 +192,7 @@ Partial Public Class Form1
                 ' Ohm, atan2(2*50*X, X² - 2500). It marks where the arc meets the outer circle, so
                 ' the label goes just outside that point. Example: X = 50 gives atan2(5000, 0) =
                 ' 90°, the top of the chart.
-                phaseW = Math.Atan2(2 * X1(i) * 50, Math.Pow(X1(i), 2) - 2500)
+                phaseW = Math.Atan2(2 * X1(i) * Z0, Math.Pow(X1(i), 2) - Z0 ^ 2)
                 xBeschriftung = DxMitte + CSng((4 + DSmith_r) * Math.Cos(phaseW))
                 ' Screen y grows downward, so the sine term is subtracted to put positive
                 ' reactance above the axis. 4 and 2.5 keep the text clear of the outer circle.
@@ -205,13 +205,13 @@ Partial Public Class Form1
             For i = 0 To 7
                 ' dx is negative here, so the centre y1 lies below the axis. That is why the
                 ' radius passed to DKreisbogen uses Math.Abs(dx).
-                dx = DSmith_r * 50 / -X1(i)
+                dx = DSmith_r * Z0 / -X1(i)
                 phiEnd = 360.0 + phiStart - 2 * Gradmass * Math.Atan2(DSmith_r, dx)
                 'Text:
                 MT = "-j " & VB.Format(X1(i), "0.#")
                 S = DxMitte + DSmith_r
                 y1 = Dy0 + DyMitte - dx
-                phaseW = Math.Atan2(2 * -X1(i) * 50, Math.Pow(X1(i), 2) - 2500)
+                phaseW = Math.Atan2(2 * -X1(i) * Z0, Math.Pow(X1(i), 2) - Z0 ^ 2)
                 xBeschriftung = DxMitte + CSng((DSmith_r + 5) * Math.Cos(phaseW))
                 y = Dy0 + DyMitte - CSng((DSmith_r + 2.5) * Math.Sin(phaseW))
                 'Kreisbogen zeichnen

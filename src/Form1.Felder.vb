@@ -49,10 +49,10 @@ Partial Public Class Form1
     ''' VB array bounds are inclusive, so (266) gives 267 elements with indices 0 to 266. All
     ''' per-point arrays here share that bound, so a loop over them must end at 266.
     ''' </summary>
-    Public dM(266) As Single
-    Public Frequenz(266) As Integer
-    Public VNAPhase(266) As Double
-    Public Amplitude(266) As Double
+    Public dM(MaxPoint) As Single
+    Public Frequenz(MaxPoint) As Integer
+    Public VNAPhase(MaxPoint) As Double
+    Public Amplitude(MaxPoint) As Double
     Public FeldzeigerAlt As Integer = 1
     Public FeldzeigerNeu As Integer = 0
     ''' <summary>
@@ -112,21 +112,21 @@ Partial Public Class Form1
     Public Phi_bot As Integer = -270
     Public PortName As String = ""
     Public RegPortName As String = ""
-    Public Scheinwiderstand(266) As Single
+    Public Scheinwiderstand(MaxPoint) As Single
     Public PortScan As Integer = 0    '0 => nein, 1 => ja
     Public PortZeiger As Integer = -1
-    Public Phase(266) As Single    'Phase
+    Public Phase(MaxPoint) As Single    'Phase
     Public ProgressbarCntr As Boolean = False
     Public Projektpfad As String = ""
-    Public r_Betr(266) As Double   'reflexionsfaktor(frequenzabhängig)
-    Public r_Im(266) As Double
-    Public r_Phi(266) As Double
-    Public r_Re(266) As Single
+    Public r_Betr(MaxPoint) As Double   'reflexionsfaktor(frequenzabhängig)
+    Public r_Im(MaxPoint) As Double
+    Public r_Phi(MaxPoint) As Double
+    Public r_Re(MaxPoint) As Single
     Public R1(7) As Double   'angepasstes Leitungsende
     Public X1(7) As Double   'angepasstes Leitungsende
     Public ReadBank As Integer = 0
     Public SatzNr As Integer = 0
-    Public SWR(266) As Single
+    Public SWR(MaxPoint) As Single
     Public ShowCnt As Integer = 0
     Public Timer1Zeiger As Integer = 0
     Public TypStr As String = ""
@@ -134,8 +134,8 @@ Partial Public Class Form1
     Public USBPortName As String = ""
     Public VNAPhiScale As Double = 1.25
     Public Wert2 As Integer = 0
-    Public Wirkwiderstand(266) As Double
-    Public Blindwiderstand(266) As Double
+    Public Wirkwiderstand(MaxPoint) As Double
+    Public Blindwiderstand(MaxPoint) As Double
     ''' <summary>
     ''' 4096 characters, indices 0 to 4095.
     ''' </summary>
@@ -262,16 +262,16 @@ Partial Public Class Form1
     ''' rows of 267 screen coordinates, one per entry of the per-point arrays such as SWR and
     ''' Frequenz.
     ''' </summary>
-    Public xSmithFeld(1, 266) As Integer
+    Public xSmithFeld(1, MaxPoint) As Integer
     Public xKoordFeld(99) As Integer
-    Public ySmithFeld(1, 266) As Integer
-    Public yRFeld(1, 266) As Integer
-    Public ySchFeld(1, 266) As Integer
-    Public yPhiFeld(1, 266) As Integer
-    Public ySWRFeld(1, 266) As Integer
-    Public yXFeld(1, 266) As Integer
-    Public yAmplFeld(1, 266) As Integer
-    Public yVNAPhaseFeld(1, 266) As Integer
+    Public ySmithFeld(1, MaxPoint) As Integer
+    Public yRFeld(1, MaxPoint) As Integer
+    Public ySchFeld(1, MaxPoint) As Integer
+    Public yPhiFeld(1, MaxPoint) As Integer
+    Public ySWRFeld(1, MaxPoint) As Integer
+    Public yXFeld(1, MaxPoint) As Integer
+    Public yAmplFeld(1, MaxPoint) As Integer
+    Public yVNAPhaseFeld(1, MaxPoint) As Integer
 #End Region
 
 End Class

@@ -481,12 +481,12 @@ Partial Public Class Form1
 
                 ' The sweep has 266 intervals. i1 is the lower sample and Rest the fraction
                 ' towards i1+1. Rel 0.25 gives 66.5, so i1 = 66 and Rest = 0.5.
-                Offset = Rel * 266
-                i1 = Int(Rel * 266)                      ' Abgerundet Integerwert berechnen
+                Offset = Rel * MaxPoint
+                i1 = Int(Rel * MaxPoint)                      ' Abgerundet Integerwert berechnen
                 ' Capping at 265 keeps i1+1 at most 266, so the data arrays need index 266. At Rel
                 ' = 1 this gives i1 = 265 and Rest = 1, which is exactly the last sample.
-                If i1 > 265 Then i1 = 265               ' max. Wert begrenzen
-                Rest = Rel * 266 - i1                    ' Rest bestimmen
+                If i1 > MaxPoint - 1 Then i1 = MaxPoint - 1               ' max. Wert begrenzen
+                Rest = Rel * MaxPoint - i1                    ' Rest bestimmen
 
 
                 ' Only Betriebsart 2 and 4 update the interpolated values; in other modes the
@@ -527,11 +527,11 @@ Partial Public Class Form1
                         SWRM(rang) = Wert1 + Rest * (Wert2 - Wert1)             ' Linear interpolieren und speichern
 
                         'Gamma Mittelpunkt berechnen 
-                        Rel = (RM(rang) ^ 2 - 50 ^ 2 + XM(rang) ^ 2)
-                        Offset = (RM(rang) + 50) ^ 2 + XM(rang) ^ 2
+                        Rel = (RM(rang) ^ 2 - Z0 ^ 2 + XM(rang) ^ 2)
+                        Offset = (RM(rang) + Z0) ^ 2 + XM(rang) ^ 2
 
                         rM_Re = Rel / Offset
-                        Rel = 100 * XM(rang)
+                        Rel = 2 * Z0 * XM(rang)
 
                         rM_Im = Rel / Offset
 
