@@ -20,10 +20,10 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub WirkBlindwiderstandMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles WirkBlindwiderstandMenuItem.Click
         Dim k As Integer
-        If Betriebsart <> 2 Then
+        If Betriebsart <> ZWEIPOL Then
             Try
                 SerialPort1.Write("BTA0" & vbCr)
-                Betriebsart = 2
+                Betriebsart = ZWEIPOL
             Catch ex As Exception
                 MsgBox("Problem mit serieller Schnittstelle!" & vbCrLf & ex.Message, MsgBoxStyle.Information)
             End Try
@@ -31,7 +31,7 @@ Partial Public Class Form1
 
         ' Darstellungsart picks the view: 0 R/X, 1 magnitude/phase, 2 SWR, 3 Smith, 4 VNA linear,
         ' 5 VNA logarithmic.
-        Darstellungsart = 0
+        Darstellungsart = WIRKBLIND
 
         ' Only marker slots 1 to 4 are cleared; slot 0 is never touched here.
         For k = 1 To 4
@@ -47,16 +47,16 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub BetragPhaseMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BetragPhaseMenuItem.Click
         Dim k As Integer
-        If Betriebsart <> 2 Then
+        If Betriebsart <> ZWEIPOL Then
             Try
                 SerialPort1.Write("BTA0" & vbCr)
-                Betriebsart = 2
+                Betriebsart = ZWEIPOL
             Catch ex As Exception
                 MsgBox("Problem mit serieller Schnittstelle!" & vbCrLf & ex.Message, MsgBoxStyle.Information)
             End Try
         End If
 
-        Darstellungsart = 1
+        Darstellungsart = BETRAGPHASE
 
         For k = 1 To 4
             MarkerGezeichnet(k) = False
@@ -71,16 +71,16 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub StehwellenverhaeltnisMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles StehwellenverhaeltnisMenuItem.Click
         Dim k As Integer
-        If Betriebsart <> 2 Then
+        If Betriebsart <> ZWEIPOL Then
             Try
                 SerialPort1.Write("BTA0" & vbCr)
-                Betriebsart = 2
+                Betriebsart = ZWEIPOL
             Catch ex As Exception
                 MsgBox("Problem mit serieller Schnittstelle!" & vbCrLf & ex.Message, MsgBoxStyle.Information)
             End Try
         End If
 
-        Darstellungsart = 2
+        Darstellungsart = STEHWELLEN
 
         For k = 1 To 4
             MarkerGezeichnet(k) = False
@@ -96,16 +96,16 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub SmithDiagrammMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles SmithDiagrammMenuItem.Click
         Dim k As Integer
-        If Betriebsart <> 2 Then
+        If Betriebsart <> ZWEIPOL Then
             Try
                 SerialPort1.Write("BTA0" & vbCr)
-                Betriebsart = 2
+                Betriebsart = ZWEIPOL
             Catch ex As Exception
                 MsgBox("Problem mit serieller Schnittstelle!" & vbCrLf & ex.Message, MsgBoxStyle.Information)
             End Try
         End If
 
-        Darstellungsart = 3
+        Darstellungsart = SMITHCHART
 
         For k = 1 To 4
             MarkerGezeichnet(k) = False
@@ -121,16 +121,16 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub VNA_LinMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles VNA_LinMenuItem.Click
         Dim k As Integer
-        If Betriebsart <> 4 Then
+        If Betriebsart <> VIERPOL Then
             Try
                 SerialPort1.Write("BTA1" & vbCr)
-                Betriebsart = 4
+                Betriebsart = VIERPOL
             Catch ex As Exception
                 MsgBox("Problem mit serieller Schnittstelle!" & vbCrLf & ex.Message, MsgBoxStyle.Information)
             End Try
         End If
 
-        Darstellungsart = 4
+        Darstellungsart = VIERPOL_LIN
 
         For k = 1 To 4
             MarkerGezeichnet(k) = False
@@ -145,16 +145,16 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub VNA_LogMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles VNA_LogMenuItem.Click
         Dim k As Integer
-        If Betriebsart <> 4 Then
+        If Betriebsart <> VIERPOL Then
             Try
                 SerialPort1.Write("BTA1" & vbCr)
-                Betriebsart = 4
+                Betriebsart = VIERPOL
             Catch ex As Exception
                 MsgBox("Problem mit serieller Schnittstelle!" & vbCrLf & ex.Message, MsgBoxStyle.Information)
             End Try
         End If
 
-        Darstellungsart = 5
+        Darstellungsart = VIERPOL_LOG
 
         For k = 1 To 4
             MarkerGezeichnet(k) = False

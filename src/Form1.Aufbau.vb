@@ -151,7 +151,7 @@ Partial Public Class Form1
         ' The flag is set and Timer1 started only after every table above is filled, so timer
         ' ticks never see empty tables.
         initialisiert = True
-        Timer1Zeiger = 0
+        Timer1Zeiger = FIRSTPAINT
         Timer1.Interval = 50
         Timer1.Start()
 
@@ -183,7 +183,7 @@ Partial Public Class Form1
             Randob = MenuStrip1.Height + 3  ' Oberer Displayrand
             Randun = ClientSize.Height - 4   ' Unterer Displayrand
 
-            If Darstellungsart <> 3 Then
+            If Darstellungsart <> SMITHCHART Then
                 ' The plot area is the client area minus the margins and the reserved free space.
                 ' Example: client width 800 at factor 1 gives 796 - 3 - 100 = 693.
                 xLaenge = Randre - Randli - xFreiKarth
@@ -621,7 +621,7 @@ Partial Public Class Form1
     ''' are.
     ''' </summary>
     Private Sub MarkerboxLabels()
-        If Betriebsart = 2 Then
+        If Betriebsart = ZWEIPOL Then
             Label2.Text = "Reell:"
             Label3.Text = "Blind:"
             Label4.Text = "Phase:"
@@ -639,7 +639,7 @@ Partial Public Class Form1
             Label33.Text = "Blind:"
             Label34.Text = "Phase:"
             Label35.Text = "SWR:"
-        ElseIf Betriebsart = 4 Then
+        ElseIf Betriebsart = VIERPOL Then
             Label2.Text = "Amplitude"
             Label3.Text = "Pegel:"
             Label4.Text = "Phase:"

@@ -59,7 +59,7 @@ Partial Public Class Form1
         ' Nur wenn die linke Maustaste gedrückt wird, darf ein Marker gehandhabt werden,
         ' sie muss zum Verschieben von Markern gedrückt bleiben (MouseMove)
 
-        If Darstellungsart = 3 Then
+        If Darstellungsart = SMITHCHART Then
             'Prüfung, ob Smith-Diagramm angeklickt wurde
             If (e.X - xMitte) ^ 2 + (e.Y - yMitte) ^ 2 < Smith_r ^ 2 Then
                 ' die 4 Marker-Positionen für Smith
@@ -170,7 +170,7 @@ Partial Public Class Form1
         ' Nur wenn die linke Maustaste gedrückt wird, darf ein Marker gehandhabt werden,
         ' sie muss zum Verschieben von Markern gedrückt bleiben (MouseMove)
 
-        If Darstellungsart = 3 Then
+        If Darstellungsart = SMITHCHART Then
 
             If (e.X - xMitte) ^ 2 + (e.Y - yMitte) ^ 2 < Smith_r ^ 2 Then
 
@@ -796,7 +796,7 @@ Partial Public Class Form1
         Dim ySWR As Double 'SWR
         Dim yRho As Double 'r
 
-        If Darstellungsart <> 3 Then '----------------------------
+        If Darstellungsart <> SMITHCHART Then '----------------------------
             ' alle horizontalen Abmessungen
             DxLaenge = DBreite - DxFreiKarth
             DyLaenge = DHoehe - DyFreiKarth

@@ -46,7 +46,7 @@ Partial Public Class Form1
                         ' points. After a sweep the state is 1, which has no case, so lines are
                         ' not evaluated and only collect until code 12 clears the buffer.
                         Select Case Datenzeiger
-                            Case 2                                                               'Sendekennung empfangen und auswerten
+                            Case HEADERZEILE                                                               'Sendekennung empfangen und auswerten
 
                                 ' The identification fields are separated by ';' in this order:
                                 ' type, mode, battery voltage in 0.01 V, start and stop frequency
@@ -69,8 +69,8 @@ Partial Public Class Form1
                                         Wert = Mid(Zeilenbuffer, 1, position - 1)
                                     Catch
                                     End Try
-                                    If (Wert = 2) And (Betriebsart <> 2) Then 'Impedanzmessung
-                                        Betriebsart = 2
+                                    If (Wert = ZWEIPOL) And (Betriebsart <> ZWEIPOL) Then 'Impedanzmessung
+                                        Betriebsart = ZWEIPOL
                                         BedienelementeStatus(3)
                                         ' Clearing FirstPage sends the following characters to the
                                         ' branch that waits for code 12, where the identification
@@ -78,8 +78,8 @@ Partial Public Class Form1
                                         ' are still parsed.
                                         FirstPage = False
                                         Platzierungen()
-                                    ElseIf (Wert = 4) And (Betriebsart <> 4) Then 'SWR-Analyzer
-                                        Betriebsart = 4
+                                    ElseIf (Wert = VIERPOL) And (Betriebsart <> VIERPOL) Then 'SWR-Analyzer
+                                        Betriebsart = VIERPOL
                                         BedienelementeStatus(4)
                                         FirstPage = False
                                         Platzierungen()
@@ -397,8 +397,8 @@ Partial Public Class Form1
                                 End If
 
                                 SatzNr = 0
-                                Datenzeiger = 3
-                            Case 3 'Messdaten werden empfangen und verarbeitet
+                                Datenzeiger = DATENZEILE
+                            Case DATENZEILE 'Messdaten werden empfangen und verarbeitet
                                 ' EinsDurchMaxPoint is 1 / 266, so point 0 lies at fStart and
                                 ' point 266 at fStart * fStopZufStart. With 1 MHz and a ratio of
                                 ' 30, point 133 lies near 5.48 MHz. The frequency is set even if
@@ -419,7 +419,7 @@ Partial Public Class Form1
                                     ' For Darstellungsart up to 3, the two values are resistance
                                     ' and reactance in 0.1 Ohm steps. Above 3 they are amplitude
                                     ' in 0.0001 steps and phase in 0.1 steps.
-                                    If Darstellungsart <= 3 Then
+                                    If Darstellungsart <= SMITHCHART Then
                                         Wirkwiderstand(SatzNr) = 0.1 * Wert
                                     Else
                                         Amplitude(SatzNr) = 0.0001 * Wert
@@ -432,7 +432,7 @@ Partial Public Class Form1
                                         Wert = Mid(Zeilenbuffer, position + 1)
                                     Catch
                                     End Try
-                                    If Darstellungsart <= 3 Then
+                                    If Darstellungsart <= SMITHCHART Then
                                         Blindwiderstand(SatzNr) = 0.1 * Wert
                                     Else
                                         VNAPhase(SatzNr) = 0.1 * Wert
@@ -444,7 +444,7 @@ Partial Public Class Form1
 
                                 ' The derived values are computed only in the impedance display
                                 ' modes.
-                                If Darstellungsart <= 3 Then ZweipolUmrechnen(SatzNr)
+                                If Darstellungsart <= SMITHCHART Then ZweipolUmrechnen(SatzNr)
 
                                 SatzNr += 1
 
@@ -469,14 +469,14 @@ Partial Public Class Form1
                                     End If
                                     ' The phase axis is rescaled before drawing, so the curve uses
                                     ' the new limits.
-                                    If Darstellungsart > 3 Then PhasenAchseSkalieren()
+                                    If Darstellungsart > SMITHCHART Then PhasenAchseSkalieren()
                                     KurveZeichnen()
 
-                                    Datenzeiger = 1
+                                    Datenzeiger = SYNCHRONZEILE
                                 End If
                         End Select
                     ElseIf AscW(b) = 12 Then
-                        Datenzeiger = 2
+                        Datenzeiger = HEADERZEILE
                         Zeilenbuffer = ""
                     End If
                 Else
@@ -490,7 +490,7 @@ Partial Public Class Form1
                         fStopZufStart = 1.01
                         FirstPage = True
                         Zeilenbuffer = ""
-                        Datenzeiger = 2
+                        Datenzeiger = HEADERZEILE
                     End If
                 End If
             Next

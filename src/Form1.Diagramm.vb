@@ -36,7 +36,7 @@ Partial Public Class Form1
         ' axis, which divides by fStart, keeps its previous content.
         If fStart > 0 Then fStopZufStart = fStop / fStart
 
-        If Darstellungsart <> 3 And fStart > 0 Then
+        If Darstellungsart <> SMITHCHART And fStart > 0 Then
             lg = Log10(fStopZufStart)             ' dekadischer Log, Basis fix auf 10
             ' lg is zero or negative when fStop <= fStart; the huge scale then pushes every tick
             ' after the first far beyond xRechts.
@@ -210,7 +210,7 @@ Partial Public Class Form1
 
         ' txtFormat keeps its settings between calls, so each block sets both alignments before
         ' drawing.
-        If Darstellungsart <> 3 Then              ' Smith
+        If Darstellungsart <> SMITHCHART Then              ' Smith
             ' x_Achse von links nach rechts: ist aufsteigend zu beschriften
             ' daher keine Darstellung für den Smith-Chart
             wy = yUnten + 5
@@ -232,7 +232,7 @@ Partial Public Class Form1
         ' y-Achse nach Darstellungsart (Bode/Smith)
         Select Case Darstellungsart
 
-            Case 0
+            Case WIRKBLIND
 
                 ' Diagramm 1, oberes - Bode: y-Achse zweiseitig beschriften
                 ' Ausrichtung:
@@ -282,7 +282,7 @@ Partial Public Class Form1
                 txtFormat.Alignment = StringAlignment.Far
                 Grafik.DrawString("|Xs| / Ohm", Font10, Brushes.Crimson, xRechts + wy, yOben - 10, txtFormat)
 
-            Case 1
+            Case BETRAGPHASE
 
                 ' Diagramm 1, oberes - Bode: y-Achse zweiseitig beschriften
                 ' Ausrichtung:
@@ -329,7 +329,7 @@ Partial Public Class Form1
                 txtFormat.Alignment = StringAlignment.Far
                 Grafik.DrawString("Phi / Grad", Font10, Brushes.Crimson, xRechts + wY, wYO, txtFormat)
 
-            Case 2
+            Case STEHWELLEN
 
                 ' Diagramm 1, oberes - Bode: y-Achse beschriften
                 ' Ausrichtung:
@@ -359,7 +359,7 @@ Partial Public Class Form1
                 wY = CType(whalb.Width, Integer) + 3
                 Grafik.DrawString("SWR", Font10, Brushes.Blue, xLinks - wY, wYO, txtFormat)
 
-            Case 4
+            Case VIERPOL_LIN
 
                 ' Ueberschrift:
                 txtFormat.Alignment = StringAlignment.Center
@@ -398,7 +398,7 @@ Partial Public Class Form1
 
                 PhasenachseBeschriften()
 
-            Case 5
+            Case VIERPOL_LOG
 
                 ' Ueberschrift:
                 txtFormat.Alignment = StringAlignment.Center
@@ -459,7 +459,7 @@ Partial Public Class Form1
         Dim whalb As SizeF
         Dim i_ As Integer
 
-        If Darstellungsart <> 3 Then              ' Smith
+        If Darstellungsart <> SMITHCHART Then              ' Smith
             ' Hilfslinien senkrecht
             For i_ = 0 To maxxIndex
 
@@ -476,7 +476,7 @@ Partial Public Class Form1
         End If
 
         ' Darstellungsart Bode
-        If Darstellungsart = 0 Or Darstellungsart = 1 Then
+        If Darstellungsart = WIRKBLIND Or Darstellungsart = BETRAGPHASE Then
 
             ' Hilfslinien waagrecht
             ' 4 Dekaden
@@ -495,7 +495,7 @@ Partial Public Class Form1
                     Grafik.DrawLine(StiftGrau20, xLinks, ywLinks, xRechts, ywLinks)
                 End If
             Next
-        ElseIf Darstellungsart = 2 Then
+        ElseIf Darstellungsart = STEHWELLEN Then
             ' Hilfslinien waagrecht
             ' SWR: nichtlinear steigend
             ' auf X alle Werte lt. Inhalt des Arrays
@@ -509,7 +509,7 @@ Partial Public Class Form1
                     Grafik.DrawLine(StiftGrau20, xLinks, ywLinks, xRechts, ywLinks)
                 End If
             Next
-        ElseIf Darstellungsart = 4 Then
+        ElseIf Darstellungsart = VIERPOL_LIN Then
             ' Hilfslinien waagrecht
             ' Amplitudenverhältnis:  lin. Achse
             ' 0.1 - 0.2 - 0.3 ......
@@ -524,7 +524,7 @@ Partial Public Class Form1
                     Grafik.DrawLine(StiftGrau20, xLinks, ywLinks, xRechts, ywLinks)
                 End If
             Next
-        ElseIf Darstellungsart = 5 Then
+        ElseIf Darstellungsart = VIERPOL_LOG Then
             yScale = (yUnten - yOben) / 12      '12 Stufen, beschriftet
             For i_ = 0 To 12
                 ywkurz = CType(i_ * yScale, Integer)
@@ -536,7 +536,7 @@ Partial Public Class Form1
                     Grafik.DrawLine(StiftGrau20, xLinks, ywLinks, xRechts, ywLinks)
                 End If
             Next
-        ElseIf Darstellungsart = 3 Then        ' Smith-Chart
+        ElseIf Darstellungsart = SMITHCHART Then        ' Smith-Chart
             'hilfslinien fuer Widerstandskreise
 
             txtFormat.Alignment = StringAlignment.Center

@@ -33,7 +33,7 @@ Partial Public Class Form1
         Dim ssize As SizeF
         Dim index As Integer
         'senkrechte Hilfslinien
-        If (Darstellungsart <> 3) Then
+        If (Darstellungsart <> SMITHCHART) Then
             For index = 0 To maxxIndex
                 xLinks = DxKoordFeld(index)
                 ' Lines on or outside DxLinks and DxRechts are skipped. Entries flagged in
@@ -48,7 +48,7 @@ Partial Public Class Form1
             Next index
         End If
 
-        If Darstellungsart = 0 Or Darstellungsart = 1 Then
+        If Darstellungsart = WIRKBLIND Or Darstellungsart = BETRAGPHASE Then
             'LogSkalenfaktor:
             DyScale = (DyUnten - DyOben) / 4
             For i = 1 To 12
@@ -67,7 +67,7 @@ Partial Public Class Form1
                     G.DrawLine(New Pen(Color.Gray, 0.18), DxLinks, Dyy, DxRechts, Dyy)
                 End If
             Next i
-        ElseIf (Darstellungsart = 2) Then
+        ElseIf (Darstellungsart = STEHWELLEN) Then
             DSWRScale = (DyUnten - DyOben)
             'waagerechte Hilfslinien
             For i = 1 To 15
@@ -80,7 +80,7 @@ Partial Public Class Form1
                     G.DrawLine(New Pen(Color.Gray, 0.18), DxLinks, Dy, DxRechts, Dy)
                 End If
             Next
-        ElseIf (Darstellungsart = 4) Then
+        ElseIf (Darstellungsart = VIERPOL_LIN) Then
             DyScale = (DyUnten - DyOben) / 10
             'waagerechte Hilfslinien
             For i = 0 To 10
@@ -92,7 +92,7 @@ Partial Public Class Form1
                     G.DrawLine(New Pen(Color.Gray, 0.18), DxLinks, Dyy, DxRechts, Dyy)
                 End If
             Next i
-        ElseIf (Darstellungsart = 5) Then
+        ElseIf (Darstellungsart = VIERPOL_LOG) Then
             DyScale = (DyUnten - DyOben) / 12
             'waagerechte Hilfslinien
             For i = 0 To 12
@@ -104,7 +104,7 @@ Partial Public Class Form1
                     G.DrawLine(New Pen(Color.Gray, 0.18), DxLinks, Dyy, DxRechts, Dyy)
                 End If
             Next i
-        ElseIf Darstellungsart = 3 Then
+        ElseIf Darstellungsart = SMITHCHART Then
             ' TxtFormat is shared, and every DrawString uses whatever alignment was set last.
             ' Moving or dropping one of these assignments shifts the text that follows.
             TxtFormat.Alignment = StringAlignment.Center
@@ -301,7 +301,7 @@ Partial Public Class Form1
         '------------Frequenzachse---------------
         ReDim xx(4)
         ReDim xxx(4)
-        If Darstellungsart <> 3 Then
+        If Darstellungsart <> SMITHCHART Then
             y0 = DyUnten + 1
 
             TxtFormat.Alignment = StringAlignment.Center
@@ -319,7 +319,7 @@ Partial Public Class Form1
 
         '------------Werteachse
         Select Case Darstellungsart
-            Case 0
+            Case WIRKBLIND
                 TxtFormat.LineAlignment = StringAlignment.Center
                 '------------Widerstand/Blindwiderstand
                 'LogSkalenfaktor:
@@ -344,7 +344,7 @@ Partial Public Class Form1
                 G.DrawString("Rs / Ohm", Font12, Brushes.Blue, DxLinks, DyOben - 2, TxtFormat)
                 G.DrawString("|Xs| / Ohm", Font12, FuellFarbeTiefRot, DxRechts, DyOben - 2, TxtFormat)
                 UeberschriftDrucken(G, DyOben - 2)
-            Case 1
+            Case BETRAGPHASE
                 TxtFormat.LineAlignment = StringAlignment.Center
                 TxtFormat.Alignment = StringAlignment.Far
                 'LogSkalenfaktor:
@@ -374,7 +374,7 @@ Partial Public Class Form1
                 G.DrawString("|Zs| / Ohm", Font12, Brushes.Blue, DxLinks, DyOben - 2, TxtFormat)
                 G.DrawString("Phasenwinkel", Font12, FuellFarbeTiefRot, DxRechts, DyOben - 2, TxtFormat)
                 UeberschriftDrucken(G, DyOben - 2)
-            Case 2
+            Case STEHWELLEN
                 TxtFormat.Alignment = StringAlignment.Far
                 TxtFormat.LineAlignment = StringAlignment.Center
                 '------------Werteachse
@@ -389,7 +389,7 @@ Partial Public Class Form1
                 TxtFormat.LineAlignment = StringAlignment.Far
                 G.DrawString("Stehwellenverhältnis", Font12, Brushes.Blue, DxLinks, DyOben - 2, TxtFormat)
                 UeberschriftDrucken(G, DyOben - 2)
-            Case 4
+            Case VIERPOL_LIN
                 TxtFormat.Alignment = StringAlignment.Far
                 TxtFormat.LineAlignment = StringAlignment.Center
                 'Skalenfaktor
@@ -408,7 +408,7 @@ Partial Public Class Form1
                 G.DrawString("Amplitudenverhältnis", Font12, Brushes.Blue, DxLinks, DyOben - 2, TxtFormat)
                 G.DrawString("Phasenwinkel in Grad", Font12, FuellFarbeTiefRot, DxRechts, DyOben - 2, TxtFormat)
                 UeberschriftDrucken(G, DyOben - 2)
-            Case 5
+            Case VIERPOL_LOG
                 TxtFormat.Alignment = StringAlignment.Far
                 TxtFormat.LineAlignment = StringAlignment.Center
                 'Skalenfaktor
@@ -450,7 +450,7 @@ Partial Public Class Form1
         ' This sample string only fixes the box width; longer readouts run past the frame.
         ssize = G.MeasureString("-j 99999,9 Ohm", Font10)
         xMMax = xShift + ssize.Width + 1.5
-        If Darstellungsart <> 3 Then
+        If Darstellungsart <> SMITHCHART Then
             'unten vier Boxen für Marker vorsehen
             xy = (DxRechts - DxLinks - 4 * xMMax) / 3
             ySpacing = xy + xMMax
@@ -494,7 +494,7 @@ Partial Public Class Form1
             End If
             ' Views 0 to 3, including the Smith chart, show impedance readouts. Views 4 and 5 show
             ' two-port amplitude, level and phase.
-            If Darstellungsart <= 3 Then
+            If Darstellungsart <= SMITHCHART Then
                 yAmpl = VB.Format(RM(j), "0.0") & " Ohm"
                 If XM(j) < 0 Then
                     ylevel = "-j " & VB.Format(Math.Abs(XM(j)), "0.0") & " Ohm"
@@ -536,7 +536,7 @@ Partial Public Class Form1
             G.DrawString(yphase, Font10, Brushes.Black, CSng(xx(j) + xShift), CSng(xxx(j) + 4 * hhilf), TxtFormat)
             G.DrawString(ysWR, Font10, Brushes.Black, CSng(xx(j) + xShift), CSng(xxx(j) + 5 * hhilf), TxtFormat)
         Next j
-        If Darstellungsart <> 3 Then
+        If Darstellungsart <> SMITHCHART Then
             ssize = G.MeasureString("Startfrequenz", Font10)
             yMMax = ssize.Height
             TxtFormat.Alignment = StringAlignment.Center

@@ -27,12 +27,12 @@ Partial Public Class Form1
 
         ' Timer1Zeiger is 6 after a curve file has been read; the heading is then the form caption
         ' or the file name. Otherwise it is a live-data line with the current time.
-        If Timer1Zeiger = 6 Then            ' Daten-Überschrift
+        If Timer1Zeiger = DATEIBETRIEB Then            ' Daten-Überschrift
 
             'des Ausdruck der Kopfzeile für jede Auflösung bereitstellen
             'den Pfad und Namen nicht ausdrucken sondern nur den Name 
 
-            If Darstellungsart <> 3 Then
+            If Darstellungsart <> SMITHCHART Then
 
                 Dim xhs As Single          ' Haupstring-Breite
                 Dim xss As Single          ' summierte Splitterbreite
@@ -157,7 +157,7 @@ Partial Public Class Form1
         Dim DeltaPhi As Single
 
 
-        If Darstellungsart <> 3 Then
+        If Darstellungsart <> SMITHCHART Then
 
             'zukünftig neu darzustellen
 
@@ -165,7 +165,7 @@ Partial Public Class Form1
 
             For k = 0 To MaxPoint
                 Select Case Darstellungsart
-                    Case 0
+                    Case WIRKBLIND
                         'Widerstand
                         DyScale = 0.25 * (DyUnten - DyOben)
 
@@ -179,7 +179,7 @@ Partial Public Class Form1
                         If RB < 0.1 Then RB = 0.1               ' 0.1 ist der Platzhalter für RB = 0
                         YP2 = DyUnten - CSng(Math.Log10(RB) * DyScale)
 
-                    Case 1
+                    Case BETRAGPHASE
                         'Impedanz Skala
                         DyScale = (DyUnten - DyOben) / 4
 
@@ -190,7 +190,7 @@ Partial Public Class Form1
                         ' linearly with DPhiScale.
                         YP2 = DyUnten - CSng((1.5707963267948966 + Phase(k)) * DPhiScale)
 
-                    Case 2
+                    Case STEHWELLEN
                         'SWR-Skala
                         DSWRScale = (DyUnten - DyOben)
 
@@ -198,7 +198,7 @@ Partial Public Class Form1
                         ' bottom and 1 at the top.
                         YP1 = DyUnten - CSng(r_Betr(k)) * DSWRScale
 
-                    Case 4
+                    Case VIERPOL_LIN
                         ' VNA 4-Pol Normalansicht
                         DyScale = DyUnten - DyOben
 
@@ -214,7 +214,7 @@ Partial Public Class Form1
                         DeltaPhi = DyPhiMax + CSng(Math.Round(Phi_top * DyPhi))         ' Nullpunkt der Y-Skala
                         YP2 = DeltaPhi - CSng(VNAPhase(k) * DyPhi)               ' aktueller Phasen-Punkt
 
-                    Case 5
+                    Case VIERPOL_LOG
                         ' VNA 4-Pol:  Ansicht standard
                         DyScale = CSng((DyUnten - DyOben) / 72)
 
@@ -256,7 +256,7 @@ Partial Public Class Form1
 
                 Else
                     ' The SWR view has a single curve.
-                    If Darstellungsart <> 2 Then
+                    If Darstellungsart <> STEHWELLEN Then
 
                         '                         dunkelrot (dunkelgrün)
                         'alten Blindwiderstand in Grafik ausgeben---------von XP1,YP3 nach XP2,YP2
@@ -332,11 +332,11 @@ Partial Public Class Form1
         txtFormat.LineAlignment = StringAlignment.Far
 
         ' Markernoten zeichnen----------------------------------
-        If Darstellungsart <> 3 Then
+        If Darstellungsart <> SMITHCHART Then
 
             For ym = 1 To 4
                 Select Case Darstellungsart
-                    Case 0
+                    Case WIRKBLIND
 
                         'Widerstand-------------------------
 
@@ -347,7 +347,7 @@ Partial Public Class Form1
                         YMmini = DyUnten - CSng(Math.Log10(XMabs(ym)) * DyScale)
 
 
-                    Case 1
+                    Case BETRAGPHASE
                         'Impedanz---------------------------
                         DyScale = (DyUnten - DyOben) / 4
 
@@ -356,7 +356,7 @@ Partial Public Class Form1
                         YMmini = DyUnten - CSng((1.5707963267948966 + PhiM(ym)) * DPhiScale)
 
 
-                    Case 2
+                    Case STEHWELLEN
 
                         'SWR-------------------------------
 
@@ -368,7 +368,7 @@ Partial Public Class Form1
                         YMini = DyUnten - CSng(rx * DSWRScale)
                         YMmini = DyUnten
 
-                    Case 4
+                    Case VIERPOL_LIN
                         ' VNA 4-Pol Normalansicht
                         DyScale = DyUnten - DyOben
 
@@ -380,7 +380,7 @@ Partial Public Class Form1
 
                         YMmini = DeltaPhi - CSng(PhaseM(ym) * (DyPhi))            ' Ordinateneinheit[Phasenwert] -> Pixel
 
-                    Case 5
+                    Case VIERPOL_LOG
                         ' VNA 4-Pol:  Ansicht standard
                         DyScale = CSng((DyUnten - DyOben) / 72)
 
@@ -452,7 +452,7 @@ Partial Public Class Form1
                 End If
 
                 ' The second marker sits on the reactance or phase curve; the SWR view has none.
-                If Darstellungsart <> 2 Then
+                If Darstellungsart <> STEHWELLEN Then
                     YM4 = YMmini
                     YM4m = YM4 - 2.25
                     If YM4m < DyOben Then YM4m = DyOben
@@ -545,7 +545,7 @@ Partial Public Class Form1
 
         Raender3D(Randli, Randob, Randre, Randun)        'Rahmen um den Hintergrund zeichnen
 
-        If Darstellungsart <> 3 Then
+        If Darstellungsart <> SMITHCHART Then
             ' alle außer Smith
 
             Raender3D(xLinks, yOben, xRechts, yUnten)     ' Rahmen um die Leinwand zeichnen
@@ -677,7 +677,7 @@ Partial Public Class Form1
 
                 ListBox1.Items.Clear()          ' ComboBox der Schnittstellen-Liste löschen
                 ListBox1.Show()
-                Timer1Zeiger = 1
+                Timer1Zeiger = PORTSUCHE
                 Timer1.Interval = 50
                 Timer1.Start()
 
@@ -832,18 +832,18 @@ Partial Public Class Form1
 
                                 Case "Betriebsart:"         'Betriebsart und Darstellungart autom. definieren
                                     If FileElement(2) = "ZWEIPOL" Then
-                                        Betriebsart = 2
+                                        Betriebsart = ZWEIPOL
                                         ' A two-pole file switches a four-pole view back to view
                                         ' 0.
-                                        If Darstellungsart > 3 Then Darstellungsart = 0      'falls vorher Vierpol
+                                        If Darstellungsart > SMITHCHART Then Darstellungsart = WIRKBLIND      'falls vorher Vierpol
                                         Call Platzierungen()
                                         Call BedienelementeStatus(1)
 
                                     ElseIf FileElement(2) = "VIERPOL" Then
-                                        Betriebsart = 4
+                                        Betriebsart = VIERPOL
                                         ' A four-pole file switches to view 5 and resets the phase
                                         ' axis to 0 down to -270.
-                                        If Darstellungsart < 4 Then Darstellungsart = 5      ' falls vorher Zweipol
+                                        If Darstellungsart < VIERPOL_LIN Then Darstellungsart = VIERPOL_LOG      ' falls vorher Zweipol
                                         Call Platzierungen()
                                         Call BedienelementeStatus(2)
                                         Phi_top = 0
@@ -938,7 +938,7 @@ Partial Public Class Form1
 
                             ' Resistance and amplitude get the floor that received data has (0.1 and
                             ' 0.0001), so that a zero from the file stays finite under Log10 and Atan.
-                            If Betriebsart = 2 Then
+                            If Betriebsart = ZWEIPOL Then
 
                                 Wirkwiderstand(k) = CSng(FileElement(3))
                                 If Wirkwiderstand(k) < 0.1 Then Wirkwiderstand(k) = 0.1
@@ -976,12 +976,12 @@ Partial Public Class Form1
 
                         MarkerfLag = True
                         ' The four-pole phase axis is rescaled before the redraw.
-                        If Betriebsart = 4 Then PhasenAchseSkalieren()
+                        If Betriebsart = VIERPOL Then PhasenAchseSkalieren()
                         GrafikAktualisieren()
 
                         MarkerFokus = 0
                         ' Value 6 also selects the file-name heading when printing.
-                        Timer1Zeiger = 6          ' Marker verschieben,  jedoch keine Markercursor aufzeichnen, wenn nicht gewünscht
+                        Timer1Zeiger = DATEIBETRIEB          ' Marker verschieben,  jedoch keine Markercursor aufzeichnen, wenn nicht gewünscht
                         Timer1.Interval = 50
                         Timer1.Start()
 

@@ -27,7 +27,7 @@ Partial Public Class Form1
 
             Select Case Darstellungsart
 
-                Case 0
+                Case WIRKBLIND
 
                     ' Y Wirkwiderstand zeichnen
                     y2 = yUnten - CInt(Log10(Wirkwiderstand(i)) * yScale)
@@ -87,7 +87,7 @@ Partial Public Class Form1
                     End If
 
 
-                Case 1
+                Case BETRAGPHASE
 
                     ' Y Scheinwiderstand zeichnen
                     y2 = yUnten - CInt(Log10(Scheinwiderstand(i)) * yScale)
@@ -140,7 +140,7 @@ Partial Public Class Form1
                     End If
 
 
-                Case 2 ' SWR
+                Case STEHWELLEN ' SWR
 
                     ' Y 
                     y1 = yUnten - CInt(r_Betr(i) * SWRScale)
@@ -172,7 +172,7 @@ Partial Public Class Form1
                         xalt = xLinks
                     End If
 
-                Case 3 ' Smith
+                Case SMITHCHART ' Smith
 
                     ' Screen y grows downward, hence the minus for the imaginary part. A magnitude
                     ' of 1 lands on the circle of radius Smith_r around (xMitte, yMitte).
@@ -214,7 +214,7 @@ Partial Public Class Form1
                     End If
 
 
-                Case 4
+                Case VIERPOL_LIN
 
                     ' This overwrites the shared yScale with the full plot height, so amplitude 1
                     ' maps to yOben and 0 maps to yUnten. Cases 0 and 1 read the same field; the
@@ -228,7 +228,7 @@ Partial Public Class Form1
                     VierpolZeichnen(i)
 
 
-                Case 5
+                Case VIERPOL_LOG
 
                     ' 72 dB span the plot height: 0 dB sits at yOben, -72 dB at yUnten, and -36 dB
                     ' lands halfway. Amplitude must be positive, because a zero makes Log10 return
@@ -378,7 +378,7 @@ Partial Public Class Form1
                 ' set only after a marker has been drawn.
                 If MarkerGezeichnet(rang) And Zweitbild Then
 
-                    If Darstellungsart <> 3 Then
+                    If Darstellungsart <> SMITHCHART Then
 
                         ' Marker loeschen
                         x1 = xMalt(rang)
@@ -406,7 +406,7 @@ Partial Public Class Form1
 
                         ' Every mode except SWR has a second marker on the second trace, whose tip
                         ' y is kept in yMbalt.
-                        If Darstellungsart <> 2 Then
+                        If Darstellungsart <> STEHWELLEN Then
 
                             y1 = yMbalt(rang)
                             y2 = y1 - 8
@@ -493,7 +493,7 @@ Partial Public Class Form1
                 ' markers show the values left from the previous call.
                 Select Case Betriebsart
 
-                    Case 2
+                    Case ZWEIPOL
 
                         Wert1 = Wirkwiderstand(i1)                              ' M = Nullpunkt
                         Wert2 = Wirkwiderstand(i1 + 1)                          ' +
@@ -539,7 +539,7 @@ Partial Public Class Form1
                         rM_Phi(rang) = Atan2(rM_Im, rM_Re)
 
 
-                    Case 4
+                    Case VIERPOL
 
                         Wert1 = Amplitude(i1)                                   ' M = Nullpunkt
                         Wert2 = Amplitude(i1 + 1)                               ' +
@@ -557,7 +557,7 @@ Partial Public Class Form1
 
                 Select Case Darstellungsart
 
-                    Case 0                                                      ' Log R / Log Z
+                    Case WIRKBLIND                                                      ' Log R / Log Z
 
                         ' The extra -2 lifts the marker tip 2 pixels above the trace.
                         y1 = yUnten - CInt(Log10(RM(rang)) * yScale) - 2
@@ -565,7 +565,7 @@ Partial Public Class Form1
                         y2 = yUnten - CInt(Log10(XMabs(rang)) * yScale) - 2
                         If y2 > yUnten Then y2 = yUnten Else If y2 < yOben Then y2 = yOben
 
-                    Case 1                                                      ' Log Z schwankende Phase
+                    Case BETRAGPHASE                                                      ' Log Z schwankende Phase
 
                         y1 = yUnten - CInt(Log10(ZM(rang)) * yScale) - 2
                         If y1 > yUnten Then y1 = yUnten Else If y1 < yOben Then y1 = yOben
@@ -574,7 +574,7 @@ Partial Public Class Form1
                         If y2 > yUnten Then y2 = yUnten Else If y2 < yOben Then y2 = yOben
 
 
-                    Case 2              'SWR
+                    Case STEHWELLEN              'SWR
 
                         ' The SWR trace plots reflection magnitude, so the interpolated SWR is
                         ' converted back to a magnitude to land on it. For example, SWR 3 gives
@@ -583,13 +583,13 @@ Partial Public Class Form1
                         y1 = yUnten - CInt(Rel * SWRScale)
                         y2 = yUnten
 
-                    Case 3              'Smith
+                    Case SMITHCHART              'Smith
 
                         x1 = xMitte + CInt(Smith_r * rM_Betr(rang) * Cos(rM_Phi(rang)))
                         y1 = yMitte - CInt(Smith_r * rM_Betr(rang) * Sin(rM_Phi(rang))) - 2
 
 
-                    Case 4                                                      ' lineare Darstellung
+                    Case VIERPOL_LIN                                                      ' lineare Darstellung
 
                         yScale = (yUnten - yOben)
                         y1 = yUnten - CInt(AmplM(rang) * yScale)
@@ -599,7 +599,7 @@ Partial Public Class Form1
 
                         If y2 > yUnten Then y2 = yUnten Else If y2 < yOben Then y2 = yOben
 
-                    Case 5                                                      ' Dezibel
+                    Case VIERPOL_LOG                                                      ' Dezibel
 
                         yScale = (yUnten - yOben) / 72
 
@@ -615,7 +615,7 @@ Partial Public Class Form1
 
                 End Select
 
-                If Darstellungsart <> 3 Then
+                If Darstellungsart <> SMITHCHART Then
 
                     ' The marker x uses the raw scrollbar value as a pixel offset, while the data
                     ' index uses the ratio. The two point at the same spot only when the scrollbar
@@ -643,7 +643,7 @@ Partial Public Class Form1
                     ' Stores the tip y so the next call can erase this triangle.
                     yMaalt(rang) = y1
 
-                    If Darstellungsart <> 2 Then
+                    If Darstellungsart <> STEHWELLEN Then
 
                         y1 = y2
                         y3 = y1 - 8
@@ -698,7 +698,7 @@ Partial Public Class Form1
                     End If
                 End If
 
-                If Betriebsart = 2 Then
+                If Betriebsart = ZWEIPOL Then
 
 
                     ' Two decimals below 10, one from 10 upward.

@@ -13,7 +13,7 @@ Partial Public Class Form1
         '==============================================================
         Select Case Ctrl    'z.B. BedienelementeStatus(2)
             Case 0          'Initialfall 
-                Betriebsart = 0
+                Betriebsart = KEINE
                 TextBox1.Enabled = False
                 TextBox2.Enabled = False
                 ComboBox1.Enabled = False
@@ -58,10 +58,10 @@ Partial Public Class Form1
                 VNA_LinMenuItem.Enabled = True
                 VNA_LogMenuItem.Enabled = True
             Case 1          'Datei geöffnet
-                Betriebsart = 2
+                Betriebsart = ZWEIPOL
                 ' Darstellungsart 0 to 3 are the file and measurement views, and 4 and up are the
                 ' VNA views, so a VNA view is reset to 0 here.
-                If Darstellungsart > 3 Then Darstellungsart = 0
+                If Darstellungsart > SMITHCHART Then Darstellungsart = WIRKBLIND
                 TextBox1.Enabled = False
                 TextBox2.Enabled = False
                 ComboBox1.Enabled = False
@@ -108,9 +108,9 @@ Partial Public Class Form1
                 VNA_LogMenuItem.Enabled = False
 
             Case 2          'VNA mit Startfrequenzen 
-                Betriebsart = 4
+                Betriebsart = VIERPOL
                 ' Forces a VNA view when coming from an impedance, SWR or Smith view.
-                If Darstellungsart < 4 Then Darstellungsart = 4
+                If Darstellungsart < VIERPOL_LIN Then Darstellungsart = VIERPOL_LIN
                 TextBox1.Enabled = False
                 TextBox2.Enabled = False
                 ComboBox1.Enabled = False
@@ -160,8 +160,8 @@ Partial Public Class Form1
             ' Unlike cases 0 to 2, the progress bar and Label46 are left as they are while
             ' measuring.
             Case 3          'Messung läuft 
-                Betriebsart = 2
-                If Darstellungsart > 3 Then Darstellungsart = 0
+                Betriebsart = ZWEIPOL
+                If Darstellungsart > SMITHCHART Then Darstellungsart = WIRKBLIND
                 TextBox1.Enabled = True
                 TextBox2.Enabled = True
                 ComboBox1.Enabled = True
@@ -206,8 +206,8 @@ Partial Public Class Form1
                 VNA_LinMenuItem.Enabled = True
                 VNA_LogMenuItem.Enabled = True
             Case 4          'VNA-Modus bei Messung
-                Betriebsart = 4
-                If Darstellungsart < 4 Then Darstellungsart = 4
+                Betriebsart = VIERPOL
+                If Darstellungsart < VIERPOL_LIN Then Darstellungsart = VIERPOL_LIN
                 TextBox1.Enabled = True
                 TextBox2.Enabled = True
                 ComboBox1.Enabled = True
@@ -268,9 +268,9 @@ Partial Public Class Form1
         ' name, 2 opens it, 3 sends CONNECT, 4 evaluates the reply, 5 processes data, and 6
         ' redraws a loaded file every 750 ms.
         Select Case Timer1Zeiger
-            Case 0          'nach Programmstart Platzierungen
+            Case FIRSTPAINT          'nach Programmstart Platzierungen
                 Platzierungen()
-            Case 1          'Port Test
+            Case PORTSUCHE          'Port Test
                 ' Ports must hold at least one entry and PortZeiger must lie between 0 and
                 ' Ports.Length - 1.
                 PortName = Ports(PortZeiger)
@@ -296,7 +296,7 @@ Partial Public Class Form1
                     ' visible rows; TopIndex is then set so the newest line stays at the bottom.
                     sichtbareZeilenzahl = CInt(Rechteck.Height / ListBox1.ItemHeight)
                     If ListBox1.Items.Count > sichtbareZeilenzahl Then ListBox1.TopIndex = ListBox1.Items.Count - sichtbareZeilenzahl
-                    Timer1Zeiger = 2
+                    Timer1Zeiger = PORTOPEN
                     Timer1.Interval = 50   'Wellenlaufzeit (5m) plus 3*T-Total
                     Timer1.Start()
                 Else
@@ -311,7 +311,7 @@ Partial Public Class Form1
                         Timer1.Start()                      'nächsten Port erfassen
                     End If
                 End If
-            Case 2      'Port liegt vor
+            Case PORTOPEN      'Port liegt vor
                 ' The old rate is saved before switching to 115200 so that both failure paths (the
                 ' Catch here and the Else in state 4) can restore it.
                 AlteBaudRate = SerialPort1.BaudRate     'speichern
@@ -320,7 +320,7 @@ Partial Public Class Form1
                     ' Any exception from Open, for example for a busy or missing port, lands in
                     ' the Catch below.
                     SerialPort1.Open()
-                    Timer1Zeiger = 3
+                    Timer1Zeiger = CONNECT_REQUEST
                     Timer1.Interval = 200
                     Timer1.Start()
                 Catch          'immer, wenn nicht geöffnet werden konnte
@@ -329,21 +329,21 @@ Partial Public Class Form1
                     ' last port, without the wrap to 0 and without counting PortScan.
                     If PortZeiger < Ports.Length - 1 Then       'wenn noch Ports im Angebot sind
                         PortZeiger = PortZeiger + 1               'nächsten Port aufreihen
-                        Timer1Zeiger = 1
+                        Timer1Zeiger = PORTSUCHE
                         Timer1.Interval = 50                'kurzen Moment auf Laufzeit warten 
                         Timer1.Start()
                     End If
                 End Try
-            Case 3      'Port geöffnet, aber vielleicht schon in "high Speed", versuche alles auf "Startzustand" bringen.
+            Case CONNECT_REQUEST      'Port geöffnet, aber vielleicht schon in "high Speed", versuche alles auf "Startzustand" bringen.
                 ' Old input is thrown away first, so the byte count in state 4 only covers what
                 ' arrived after CONNECT.
                 SerialPort1.DiscardInBuffer()
                 '------Paketstart an Schnittstelle senden ----------------
                 SerialPort1.Write("CONNECT" & Chr(13))
-                Timer1Zeiger = 4
+                Timer1Zeiger = GET_REPLY
                 Timer1.Interval = 500
                 Timer1.Start()
-            Case 4      'wurde was zurück gesendet?
+            Case GET_REPLY      'wurde was zurück gesendet?
                 i = SerialPort1.BytesToRead
                 ' More than 200 bytes within the 500 ms wait counts as a device found; 200 bytes
                 ' or fewer counts as no answer on this port.
@@ -407,7 +407,7 @@ Partial Public Class Form1
                     Timer2.Start()
 
                     ' After 50 ms, state 5 hands over to DatenVerarbeiten.
-                    Timer1Zeiger = 5
+                    Timer1Zeiger = STATIONAER
                     Timer1.Interval = 50                    'kurzen Moment auf Laufzeit warten 
                     Timer1.Start()
                 Else                                'kein display gefunden; bisher probierten Port inc und Port zeiger anpassen
@@ -420,7 +420,7 @@ Partial Public Class Form1
                         PortScan = PortScan + 1
                         PortZeiger = PortZeiger + 1         'bedingt INC
                         If PortZeiger > Ports.Length - 1 Then PortZeiger = 0
-                        Timer1Zeiger = 1
+                        Timer1Zeiger = PORTSUCHE
                         Timer1.Interval = 50                'kurzen Moment auf Laufzeit warten 'immer nach ersten Open
                         Timer1.Start()                      'nächsten Port untersuchen
                     Else
@@ -430,9 +430,9 @@ Partial Public Class Form1
                         MsgBox("Schnittstelle antwortet nicht.")
                     End If
                 End If
-            Case 5      'Ist nach BreakCmd aktiv 
+            Case STATIONAER      'Ist nach BreakCmd aktiv 
                 DatenVerarbeiten()
-            Case 6      'Kommt nach Timer 750 msec vom Laden
+            Case DATEIBETRIEB      'Kommt nach Timer 750 msec vom Laden
                 ' The title bar shows the file that is currently displayed.
                 Text = "TELVIVIO Mk3:  zeige Datei  " & Dateiname
                 MarkerfLag = True
