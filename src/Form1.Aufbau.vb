@@ -166,10 +166,8 @@ Partial Public Class Form1
         Dim dx As Int32
         Dim dy As Int32
         Dim DeltaR As Double
-        Dim Metrik As Int32
 
         Dim DeltaPhi As Double
-        Dim Zaehler As Int32
         Dim Wert As Double
         Dim Delta As Double
         Dim delt As Int32

@@ -53,7 +53,7 @@ Partial Public Class Form1
 
         Dim i As Integer, xM(5) As Integer
         Dim dx As Integer, dxMin As Single, MarkerNo As Integer
-        Dim h As Integer, ua As Integer, ub As Integer
+        Dim h As Integer, ua As Integer
 
         If e.Button <> MouseButtons.Left Then Exit Sub
         ' Nur wenn die linke Maustaste gedrückt wird, darf ein Marker gehandhabt werden,
@@ -160,7 +160,7 @@ Partial Public Class Form1
 
         Dim i As Integer
         Dim dx As Integer, dxMin As Double
-        Dim h As Integer, ua As Integer, ub As Integer
+        Dim h As Integer
         Dim dxy(MaxPoint) As Double
 
 

@@ -204,7 +204,7 @@ Partial Public Class Form1
         Dim wyLinePix As Double
         Dim wc As Integer
         Dim wtext As String
-        Dim wX, ywLinks, ywRechts, wy, wYM, wYO As Integer
+        Dim wX, ywLinks, ywRechts, wy, wYO As Integer
         Dim whalb As SizeF
         Dim i_ As Integer
 

@@ -10,7 +10,6 @@ Partial Public Class Form1
         'Hilfslinien quer
         '------------
         Dim Yd As Double
-        Dim DdBScale As Single
         Dim Dy As Single
         Dim Dyy As Single
         Dim i As Integer
@@ -19,7 +18,6 @@ Partial Public Class Form1
         Dim S As Single
         Dim phaseW As Double
         Dim xpos As Single
-        Dim DXpos As Single
         Dim MT As String
         Dim MTHeight As Single
         Dim MTWidth As Single
@@ -28,21 +26,19 @@ Partial Public Class Form1
         Dim xBeschriftung As Single
         Dim x2 As Single
         Dim y1 As Single
-        Dim xLinks As Single
-        Dim yOben As Single
         Dim ssize As SizeF
         Dim index As Integer
         'senkrechte Hilfslinien
         If (Darstellungsart <> SMITHCHART) Then
             For index = 0 To maxxIndex
-                xLinks = DxKoordFeld(index)
+                xpos = DxKoordFeld(index)
                 ' Lines on or outside DxLinks and DxRechts are skipped. Entries flagged in
                 ' xColorFeld get the heavier pen.
-                If (xLinks > DxLinks And xLinks < DxRechts) Then
+                If (xpos > DxLinks And xpos < DxRechts) Then
                     If xColorFeld(index) = True Then
-                        G.DrawLine(New Pen(Color.Gray, 0.35), xLinks, DyOben, xLinks, DyUnten)
+                        G.DrawLine(New Pen(Color.Gray, 0.35), xpos, DyOben, xpos, DyUnten)
                     Else
-                        G.DrawLine(New Pen(Color.Gray, 0.18), xLinks, DyOben, xLinks, DyUnten)
+                        G.DrawLine(New Pen(Color.Gray, 0.18), xpos, DyOben, xpos, DyUnten)
                     End If
                 End If
             Next index
@@ -266,17 +262,16 @@ Partial Public Class Form1
 
     Private Sub DiagrammTexteDrucken(ByVal G As Graphics)
 
-        Dim xx As Single()
-        Dim xxx As Single()
+        Dim xMarkerbox As Single()
+        Dim yMarkerbox As Single()
         '------------Geometrie
         Dim logscale As Double
         Dim x As Single
         Dim x1 As Single
         Dim hhilf As Single
         Dim RLevel As Integer
-        Dim i, j As Integer
+        Dim j As Integer
         Dim xpos As Single
-        Dim DScale As Single
         Dim s As String
 
         Dim ySpacing As Single
@@ -286,7 +281,6 @@ Partial Public Class Form1
         Dim xShift As Single
         Dim yShift As Single
         Dim x2 As Single
-        Dim x3 As Single
         Dim y As Single
         Dim y1 As Single
         Dim xy As Single
@@ -299,8 +293,8 @@ Partial Public Class Form1
         Dim ysWR As String
         Dim ssize As SizeF
         '------------Frequenzachse---------------
-        ReDim xx(4)
-        ReDim xxx(4)
+        ReDim xMarkerbox(4)
+        ReDim yMarkerbox(4)
         If Darstellungsart <> SMITHCHART Then
             y0 = DyUnten + 1
 
@@ -455,36 +449,36 @@ Partial Public Class Form1
             xy = (DxRechts - DxLinks - 4 * xMMax) / 3
             ySpacing = xy + xMMax
             For j = 1 To 4
-                xx(j) = DxLinks + (j - 1) * ySpacing
-                xxx(j) = Dy0 + DHoehe - yShift - 10
+                xMarkerbox(j) = DxLinks + (j - 1) * ySpacing
+                yMarkerbox(j) = Dy0 + DHoehe - yShift - 10
             Next j
         Else
             'rechts vier Boxen für Marker vorsehen
             yMMax = (DHoehe - DyFreiSmith - 4 * yShift) / 3
             ySpacing = yMMax + yShift
             For j = 1 To 4
-                xx(j) = Dx0 + DBreite - xMMax - 17.5
-                xxx(j) = Dy0 + (j - 1) * ySpacing + 17.5
+                xMarkerbox(j) = Dx0 + DBreite - xMMax - 17.5
+                yMarkerbox(j) = Dy0 + (j - 1) * ySpacing + 17.5
             Next j
         End If
         For j = 1 To 4
-            x = CSng(xx(j) + 3)
+            x = xMarkerbox(j) + 3
             x1 = x + Mwidth
-            x2 = CSng(xx(j)) + xMMax
-            y = CSng(xxx(j)) + yShift
+            x2 = xMarkerbox(j) + xMMax
+            y = yMarkerbox(j) + yShift
             'links oberes L
-            G.DrawLine(New Pen(Color.Gray, 0.18), x, CSng(xxx(j)), CSng(xx(j)), CSng(xxx(j)))
+            G.DrawLine(New Pen(Color.Gray, 0.18), x, yMarkerbox(j), xMarkerbox(j), yMarkerbox(j))
             'links senkrecht
-            G.DrawLine(New Pen(Color.Gray, 0.18), CSng(xx(j)), CSng(xxx(j)), CSng(xx(j)), y)
+            G.DrawLine(New Pen(Color.Gray, 0.18), xMarkerbox(j), yMarkerbox(j), xMarkerbox(j), y)
             'waagrecht
-            G.DrawLine(New Pen(Color.Gray, 0.18), CSng(xx(j)), y, x2, y)
+            G.DrawLine(New Pen(Color.Gray, 0.18), xMarkerbox(j), y, x2, y)
             'rechts senkrecht
-            G.DrawLine(New Pen(Color.Gray, 0.18), x2, y, x2, CSng(xxx(j)))
+            G.DrawLine(New Pen(Color.Gray, 0.18), x2, y, x2, yMarkerbox(j))
             'Rechts oberes L
-            G.DrawLine(New Pen(Color.Gray, 0.18), x2, CSng(xxx(j)), x1, CSng(xxx(j)))
+            G.DrawLine(New Pen(Color.Gray, 0.18), x2, yMarkerbox(j), x1, yMarkerbox(j))
             TxtFormat.Alignment = StringAlignment.Near
             TxtFormat.LineAlignment = StringAlignment.Center
-            G.DrawString(MTitle(j), Font10, Brushes.Black, x, CSng(xxx(j)), TxtFormat)
+            G.DrawString(MTitle(j), Font10, Brushes.Black, x, yMarkerbox(j), TxtFormat)
             ' From exactly 1 MHz upward the readout is in MHz with four decimals, e.g. 3500000 Hz
             ' is shown as 3.5 MHz to four places. Below that it is in kHz with three decimals.
             If fM(j) >= 1000000 Then
@@ -509,11 +503,11 @@ Partial Public Class Form1
                     ysWR = VB.Format(SWRM(j), "0.0")
                 End If
                 TxtFormat.Alignment = StringAlignment.Far
-                G.DrawString("Frequenz:", Font10, Brushes.Black, CSng(xx(j) + xShift), CSng(xxx(j) + hhilf), TxtFormat)
-                G.DrawString("Reell:", Font10, Brushes.Black, CSng(xx(j) + xShift), CSng(xxx(j) + 2 * hhilf), TxtFormat)
-                G.DrawString("Blind:", Font10, Brushes.Black, CSng(xx(j) + xShift), CSng(xxx(j) + 3 * hhilf), TxtFormat)
-                G.DrawString("Phase:", Font10, Brushes.Black, CSng(xx(j) + xShift), CSng(xxx(j) + 4 * hhilf), TxtFormat)
-                G.DrawString("SWR:", Font10, Brushes.Black, CSng(xx(j) + xShift), CSng(xxx(j) + 5 * hhilf), TxtFormat)
+                G.DrawString("Frequenz:", Font10, Brushes.Black, xMarkerbox(j) + xShift, yMarkerbox(j) + hhilf, TxtFormat)
+                G.DrawString("Reell:", Font10, Brushes.Black, xMarkerbox(j) + xShift, yMarkerbox(j) + 2 * hhilf, TxtFormat)
+                G.DrawString("Blind:", Font10, Brushes.Black, xMarkerbox(j) + xShift, yMarkerbox(j) + 3 * hhilf, TxtFormat)
+                G.DrawString("Phase:", Font10, Brushes.Black, xMarkerbox(j) + xShift, yMarkerbox(j) + 4 * hhilf, TxtFormat)
+                G.DrawString("SWR:", Font10, Brushes.Black, xMarkerbox(j) + xShift, yMarkerbox(j) + 5 * hhilf, TxtFormat)
             Else
                 yAmpl = VB.Format(AmplM(j), "0.0000")
                 ylevel = VB.Format(PegelM(j), "0.0") & " dB"
@@ -521,20 +515,20 @@ Partial Public Class Form1
                 ysWR = VB.Format(PhaseMrad(j), "0.000") & " rad"
                 'Zuweisung:
                 TxtFormat.Alignment = StringAlignment.Far
-                G.DrawString("Frequenz:", Font10, Brushes.Black, CSng(xx(j) + xShift), CSng(xxx(j) + hhilf), TxtFormat)
-                G.DrawString("Amplitude:", Font10, Brushes.Black, CSng(xx(j) + xShift), CSng(xxx(j) + 2 * hhilf), TxtFormat)
-                G.DrawString("Pegel:", Font10, Brushes.Black, CSng(xx(j) + xShift), CSng(xxx(j) + 3 * hhilf), TxtFormat)
-                G.DrawString("Phase:", Font10, Brushes.Black, CSng(xx(j) + xShift), CSng(xxx(j) + 4 * hhilf), TxtFormat)
+                G.DrawString("Frequenz:", Font10, Brushes.Black, xMarkerbox(j) + xShift, yMarkerbox(j) + hhilf, TxtFormat)
+                G.DrawString("Amplitude:", Font10, Brushes.Black, xMarkerbox(j) + xShift, yMarkerbox(j) + 2 * hhilf, TxtFormat)
+                G.DrawString("Pegel:", Font10, Brushes.Black, xMarkerbox(j) + xShift, yMarkerbox(j) + 3 * hhilf, TxtFormat)
+                G.DrawString("Phase:", Font10, Brushes.Black, xMarkerbox(j) + xShift, yMarkerbox(j) + 4 * hhilf, TxtFormat)
                 ' The fifth row repeats the caption "Phase:" because it shows the same phase in
                 ' radians.
-                G.DrawString("Phase:", Font10, Brushes.Black, CSng(xx(j) + xShift), CSng(xxx(j) + 5 * hhilf), TxtFormat)
+                G.DrawString("Phase:", Font10, Brushes.Black, xMarkerbox(j) + xShift, yMarkerbox(j) + 5 * hhilf, TxtFormat)
             End If
             TxtFormat.Alignment = StringAlignment.Near
-            G.DrawString(yF, Font10, Brushes.Black, CSng(xx(j) + xShift), CSng(xxx(j) + hhilf), TxtFormat)
-            G.DrawString(yAmpl, Font10, Brushes.Black, CSng(xx(j) + xShift), CSng(xxx(j) + 2 * hhilf), TxtFormat)
-            G.DrawString(ylevel, Font10, Brushes.Black, CSng(xx(j) + xShift), CSng(xxx(j) + 3 * hhilf), TxtFormat)
-            G.DrawString(yphase, Font10, Brushes.Black, CSng(xx(j) + xShift), CSng(xxx(j) + 4 * hhilf), TxtFormat)
-            G.DrawString(ysWR, Font10, Brushes.Black, CSng(xx(j) + xShift), CSng(xxx(j) + 5 * hhilf), TxtFormat)
+            G.DrawString(yF, Font10, Brushes.Black, xMarkerbox(j) + xShift, yMarkerbox(j) + hhilf, TxtFormat)
+            G.DrawString(yAmpl, Font10, Brushes.Black, xMarkerbox(j) + xShift, yMarkerbox(j) + 2 * hhilf, TxtFormat)
+            G.DrawString(ylevel, Font10, Brushes.Black, xMarkerbox(j) + xShift, yMarkerbox(j) + 3 * hhilf, TxtFormat)
+            G.DrawString(yphase, Font10, Brushes.Black, xMarkerbox(j) + xShift, yMarkerbox(j) + 4 * hhilf, TxtFormat)
+            G.DrawString(ysWR, Font10, Brushes.Black, xMarkerbox(j) + xShift, yMarkerbox(j) + 5 * hhilf, TxtFormat)
         Next j
         If Darstellungsart <> SMITHCHART Then
             ssize = G.MeasureString("Startfrequenz", Font10)

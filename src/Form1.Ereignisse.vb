@@ -216,7 +216,7 @@ Partial Public Class Form1
 
                     Case VIERPOL_LOG
                         ' VNA 4-Pol:  Ansicht standard
-                        DyScale = CSng((DyUnten - DyOben) / 72)
+                        DyScale = (DyUnten - DyOben) / 72
 
                         ' 20 * Log10 turns the amplitude ratio into dB. 0 dB sits at DyOben and
                         ' the plot height covers 72 dB, so amplitude 0.1 (-20 dB) lands 20/72 of
@@ -277,8 +277,8 @@ Partial Public Class Form1
 
                 End If                                        ' Bildschirmzeichnung-----------------
 
-                YP0 = CSng(YP1)               ' aktuellen Nach alt-Wert übergeben
-                YP3 = CSng(YP2)
+                YP0 = YP1               ' aktuellen Nach alt-Wert übergeben
+                YP3 = YP2
 
             Next k
 
@@ -301,7 +301,7 @@ Partial Public Class Form1
                 End If
 
                 XP1 = XP2                                       ' aktuellen Nach alt-Wert übergeben
-                YP3 = CSng(YP2)
+                YP3 = YP2
 
             Next k
         End If               ' alle außer Smith
@@ -321,7 +321,7 @@ Partial Public Class Form1
         Dim DeltaPhi As Single
         Dim ym, m As Integer
         Dim rx As Single
-        Dim LXL, LXM, LXR, YM4, YM4m As Single
+        Dim LXL, LXR, YM4, YM4m As Single
         Dim HeightofText As Single
 
 
@@ -365,7 +365,7 @@ Partial Public Class Form1
                         ' The SWR is turned back into the reflection magnitude to match the curve
                         ' scale. SWR 3 gives 0.5 (half the height); SWR 1 gives 0 (the bottom).
                         rx = CSng((SWRM(ym) - 1) / (SWRM(ym) + 1))
-                        YMini = DyUnten - CSng(rx * DSWRScale)
+                        YMini = DyUnten - rx * DSWRScale
                         YMmini = DyUnten
 
                     Case VIERPOL_LIN
@@ -382,7 +382,7 @@ Partial Public Class Form1
 
                     Case VIERPOL_LOG
                         ' VNA 4-Pol:  Ansicht standard
-                        DyScale = CSng((DyUnten - DyOben) / 72)
+                        DyScale = (DyUnten - DyOben) / 72
 
                         YMini = DyOben - CSng((PegelM(ym)) * DyScale)     ' Ordinateneinheit[Amplitude] -> Pixel
 
@@ -426,7 +426,7 @@ Partial Public Class Form1
                         Linear = CSng(HScrollBar4.Value / HScrollBar4.Maximum)
                 End Select
 
-                LX = CSng(DxLinks + Linear * (DxRechts - DxLinks))
+                LX = DxLinks + Linear * (DxRechts - DxLinks)
 
                 ' A small triangle, 3 units wide and 2.25 high, whose tip touches the curve point.
                 LXL = LX + 1.5
@@ -447,8 +447,8 @@ Partial Public Class Form1
 
                 ' The number is drawn only if it fits between the side edges and below the top
                 ' edge; otherwise only the triangle appears.
-                If LX - 1.5 > DxLinks And LX + 1.5 < DxRechts And YM4m - 0 - HeightofText > DyOben Then
-                    G.DrawString(CStr(ym), Font10, Brushes.Black, LX, YM4m - 0, txtFormat)
+                If LX - 1.5 > DxLinks And LX + 1.5 < DxRechts And YM4m - HeightofText > DyOben Then
+                    G.DrawString(CStr(ym), Font10, Brushes.Black, LX, YM4m, txtFormat)
                 End If
 
                 ' The second marker sits on the reactance or phase curve; the SWR view has none.
@@ -464,8 +464,8 @@ Partial Public Class Form1
                         G.DrawLine(Stift, LXR, YM4m, LX, YM4)
                     End Using
 
-                    If LX - 1.5 > DxLinks And LX + 1.5 < DxRechts And YM4m - 0 - HeightofText > DyOben Then
-                        G.DrawString(CStr(ym), Font10, Brushes.Black, LX, YM4m - 0, txtFormat)
+                    If LX - 1.5 > DxLinks And LX + 1.5 < DxRechts And YM4m - HeightofText > DyOben Then
+                        G.DrawString(CStr(ym), Font10, Brushes.Black, LX, YM4m, txtFormat)
                     End If
 
                 End If         ' unterer Marker
@@ -492,7 +492,7 @@ Partial Public Class Form1
                 End Using
 
 
-                G.DrawString(CStr(m), Font10, Brushes.Black, LX, YM4m - 0, txtFormat)
+                G.DrawString(CStr(m), Font10, Brushes.Black, LX, YM4m, txtFormat)
 
 
             Next m

@@ -352,7 +352,7 @@ Partial Public Class Form1
 
         Dim Rel As Double
 
-        Dim i1, i2, rang, ui, y, y1, y2, y3, x1, x2, x3 As Integer
+        Dim i1, rang, y1, y2, y3, x1, x2, x3 As Integer
         Dim Offset As Double
         Dim Wert1 As Double
         Dim Wert2 As Double
@@ -481,7 +481,6 @@ Partial Public Class Form1
 
                 ' The sweep has 266 intervals. i1 is the lower sample and Rest the fraction
                 ' towards i1+1. Rel 0.25 gives 66.5, so i1 = 66 and Rest = 0.5.
-                Offset = Rel * MaxPoint
                 i1 = Int(Rel * MaxPoint)                      ' Abgerundet Integerwert berechnen
                 ' Capping at 265 keeps i1+1 at most 266, so the data arrays need index 266. At Rel
                 ' = 1 this gives i1 = 265 and Rest = 1, which is exactly the last sample.
