@@ -5,12 +5,12 @@ Imports Microsoft.Win32
 
 Partial Public Class Form3
 
-    Const CRLF  As String = vbLf & vbCr                         'CR/LF-Steuerzeichen
+    Const CRLF  As String = vbCrLf                              'CR/LF-Steuerzeichen
    
     Private Sub Form3_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        Label4.Text = "Version:" & vbCr & vbLf & "3.39"
-        Label5.Text = "Datum:" & vbCr & vbLf & Form1.CompileDate
+        Label4.Text = "Version:" & CRLF & Form1.VersionsNr
+        Label5.Text = "Datum:" & CRLF & Form1.CompileDate
 
     End Sub
 
