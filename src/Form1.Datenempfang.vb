@@ -545,26 +545,26 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub ZweipolUmrechnen(ByVal SatzNr As Int32)
         'Berechnung von Scheinwiderstand, Phase, Reflexionsfaktor (r_Betr, r_Phi) und SWR
-        Dim reind, rein, nenner, tge As Double
+        Dim zaehler, nenner, realteil, imagteil As Double
 
         Scheinwiderstand(SatzNr) = Sqrt(Wirkwiderstand(SatzNr) ^ 2 + Blindwiderstand(SatzNr) ^ 2) 'Betrag von R
         Phase(SatzNr) = Atan(Blindwiderstand(SatzNr) / Wirkwiderstand(SatzNr))  'Phasenwinkel von R
 
         'Anpassung auf 50 Ohm; 
-        reind = Wirkwiderstand(SatzNr) ^ 2 - Z0 ^ 2 + Blindwiderstand(SatzNr) ^ 2
-        rein = (Wirkwiderstand(SatzNr) + Z0) ^ 2 + Blindwiderstand(SatzNr) ^ 2
-        ' nenner ends up holding the real part and tge the imaginary part of (Z - 50) / (Z + 50),
-        ' both over the common denominator rein. Example: R = 25, X = 0 gives (625 - 2500) / 5625
-        ' = -0.333, so r_Betr = 0.333 and SWR = 1.333 / 0.667 = 2.0.
-        nenner = reind / rein
-        reind = 2 * Z0 * Blindwiderstand(SatzNr)
-        tge = reind / rein
+        zaehler = Wirkwiderstand(SatzNr) ^ 2 - Z0 ^ 2 + Blindwiderstand(SatzNr) ^ 2
+        nenner = (Wirkwiderstand(SatzNr) + Z0) ^ 2 + Blindwiderstand(SatzNr) ^ 2
+        ' realteil and imagteil are the real and imaginary part of (Z - 50) / (Z + 50), each
+        ' numerator over the common denominator nenner. Example: R = 25, X = 0 gives
+        ' (625 - 2500) / 5625 = -0.333, so r_Betr = 0.333 and SWR = 1.333 / 0.667 = 2.0.
+        realteil = zaehler / nenner
+        zaehler = 2 * Z0 * Blindwiderstand(SatzNr)
+        imagteil = zaehler / nenner
 
-        r_Betr(SatzNr) = Sqrt(nenner ^ 2 + tge ^ 2)
+        r_Betr(SatzNr) = Sqrt(realteil ^ 2 + imagteil ^ 2)
         SWR(SatzNr) = (1 + r_Betr(SatzNr)) / (1 - r_Betr(SatzNr))
         ' Atan2 gives the reflection angle over the full circle, unlike the Atan used for the
         ' phase of Z.
-        r_Phi(SatzNr) = Math.Atan2(tge, nenner)
+        r_Phi(SatzNr) = Math.Atan2(imagteil, realteil)
     End Sub
 
     ''' <summary>
