@@ -46,8 +46,8 @@ Partial Public Class Form1
     Public Dateiname As String = ""
     Public Datenzeiger As Integer = 0  'Zeiger-Variable V
     ''' <summary>
-    ''' VB array bounds are inclusive, so (266) gives 267 elements with indices 0 to 266. All
-    ''' per-point arrays here share that bound, so a loop over them must end at 266.
+    ''' VB array bounds are inclusive, so (MaxPoint) gives 267 elements with indices 0 to 266. All
+    ''' per-point arrays here share that bound, so a loop over them must end at MaxPoint.
     ''' </summary>
     Public dM(MaxPoint) As Single
     Public Frequenz(MaxPoint) As Integer
